@@ -11,6 +11,36 @@ Namespace Drainage
 ''' </summary>
 Module BasinState
 
+    ' Codes of the facility settings read and written here, as the parallel code in
+    ' DrainageState and the printers use the same fields.
+    Private Enum KARYU
+        CHEC = 2
+    End Enum
+    Private Enum HVPCH
+        IPCH = 2
+    End Enum
+    Private Enum IKASEN
+        OMEGATA = 1
+        CHUUGATA = 2
+        KOGATA = 3
+    End Enum
+    Private Enum ITANFUKU
+        NASI = 0
+    End Enum
+    Private Enum ITENGOU
+        NASI = 0
+        ARI = 1
+    End Enum
+    Private Enum KAIZOU
+        KAI = 1
+    End Enum
+    Private Enum HAKEI
+        JIKA = 5
+    End Enum
+    Private Enum HORYU
+        KAWA = 1
+    End Enum
+
     ''' <summary>
     ''' This pauses the calling thread for the given number of milliseconds.
     ''' </summary>

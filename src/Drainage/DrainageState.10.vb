@@ -1,12 +1,12 @@
 Namespace Drainage
     Partial Module DrainageState
 
-        ''' <summary>
-        ''' Smallest time step, in minutes, that TPCHcheck tries when the current step is below 1.
-        ''' </summary>
-        Public Const TOSHIPCH As Single = 0.1
-
         '印刷用変数ーーーーーーーーーーーーーーーーーー
+        ' Line pitch, text height and half-width character width in mm, as ReportPrinter.11's
+        ' sheet prints them.
+        Public LH As Single = 5
+        Public p10pt As Single = 4
+        Public tnclen As Single = 2
         '計算用変数ーーーーーーーーーーーーーーーーーー
 
         ''' <summary>

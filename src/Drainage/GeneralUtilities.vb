@@ -320,7 +320,7 @@ Module GeneralUtilities
     End Sub
 
     'ファイル保存メソッド
-    Public Sub SaveData(FilePath As String, Data As String())
+    Public Sub SaveData(FilePath As String, ParamArray Data As Object())
         ' The file is overwritten, not appended, and written in Shift-JIS. Fields are joined with
         ' commas without quoting, so a value holding a comma comes back from ReadData as two
         ' fields.
@@ -341,7 +341,7 @@ Module GeneralUtilities
     ''' <summary>
     ''' The caller owns SW; it is left open so several lines can be written to the same file.
     ''' </summary>
-    Public Sub SaveData(ByRef SW As IO.StreamWriter, Data As String())
+    Public Sub SaveData(ByRef SW As IO.StreamWriter, ParamArray Data As Object())
         Dim NowItem As Integer = 0
         For Each Str As String In Data
             If NowItem = 0 Then
@@ -422,6 +422,8 @@ Module GeneralUtilities
             PD.DefaultPageSettings.PrinterSettings.SetHdevnames(hDevNames)
             PD.PrinterSettings.SetHdevmode(hDevMode)
             PD.PrinterSettings.SetHdevnames(hDevNames)
+        Catch ex As NotImplementedException
+            ' Mono has no DEVMODE: the document keeps the printer's own settings.
         Finally
             If hDevMode <> IntPtr.Zero Then
                 GlobalFree(hDevMode)

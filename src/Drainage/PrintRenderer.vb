@@ -113,7 +113,7 @@ Module PrintRenderer
     ''' up to the next space. The base text is printed first with the markers removed or blanked,
     ''' then each raised piece is printed over its gap.
     ''' </summary>
-    Sub PrnTani(ByVal X As Single, ByVal Y As Single, ByVal w As Integer, ByVal t As String, ByVal p As Single, ByVal H As Single, ByVal Col As Long)
+    Sub PrnTani(ByVal X As Single, ByVal Y As Single, ByVal w As Integer, ByVal t As String, Optional ByVal p As Single = 0, Optional ByVal H As Single = 0, Optional ByVal Col As Long = 0)
 
         Dim g1 As Graphics
 
@@ -443,7 +443,7 @@ Module PrintRenderer
     ''' Plain text at X, Y in mm with H as the text height in mm. This is the only routine here that
     ''' starts a new page.
     ''' </summary>
-    Sub PrnText(ByVal X As Single, ByVal Y As Single, ByVal w As Integer, ByVal t As String, ByVal p As Integer, ByVal H As Double, ByVal Col As Long)
+    Sub PrnText(ByVal X As Single, ByVal Y As Single, ByVal w As Integer, ByVal t As String, Optional ByVal p As Integer = 0, Optional ByVal H As Double = 0, Optional ByVal Col As Long = 0)
 
         Dim g1 As Graphics
 
@@ -522,7 +522,7 @@ Module PrintRenderer
     ''' Coordinates are in mm. The colour comes from QBColor index Col and the dash style from VB6
     ''' style Stl.
     ''' </summary>
-    Sub PrnLine(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByVal Wid As Single, ByVal Stl As Integer, ByVal Col As Long)
+    Sub PrnLine(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByVal Wid As Single, Optional ByVal Stl As Integer = 0, Optional ByVal Col As Long = 0)
 
         PSX1 = X1
 
@@ -625,7 +625,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
     ''' Four separate lines, corner to corner in order. Each side is a PrnLine, so each updates the
     ''' bottom position.
     ''' </summary>
-    Sub PrnBox(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByVal Wid As Single, ByVal Stl As Integer, ByVal Col As Long)
+    Sub PrnBox(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByVal Wid As Single, Optional ByVal Stl As Integer = 0, Optional ByVal Col As Long = 0)
 
         PrnLine(X1, Y1, X2, Y1, Wid, Stl, Col)
         PrnLine(X2, Y1, X2, Y2, Wid, Stl, Col)

@@ -467,5 +467,225 @@ Partial Module ReportPrinter
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Prints one pond's block of the maximum-value table for CurrentRow, ColumnIndex2: a table
+    ''' with one row per assumed section (case) giving Qomax, Hmax, Fmax (IHFV 1), Vmax, Qosin
+    ''' (ISIN 1, 2 or 5) and the trench void storage (IRE6 1), then one line with Qimax, Qc and
+    ''' HWL. The rows follow the caller's sizing of a block: 2 header rows, one row per case, a
+    ''' check row under each case that has an Over text, ISARA other than 1 or a trench, a maximum
+    ''' row when more than one case is listed (or one of several cases before the last stage), and
+    ''' the summary line. The columns match its widths: 115 units, plus about 18 for Qosin and 28
+    ''' for the trench column at text size MojisizeL.
+    ''' With IRE11 > 0 the caller lays the ponds of the last stage out in lines: it prints each
+    ''' title, moves CurrentValue from line to line and places slot n at PageX1 + n × (Xfx2 - Xfx1
+    ''' + 5). The table then starts one row below the title at that same X, and CurrentValue is
+    ''' left on the title row, except after the last pond, where it moves to the last row of the
+    ''' tallest block of the line so the Over note below does not overwrite it. Otherwise the block
+    ''' starts one row down at PageX1 and CurrentValue ends on its last row.
+    ''' SM1, SM2 and IHYOJIKAI keep the line's row, its page and the tables already on it, and
+    ''' ZHMAX the tallest block of the line, between calls; they rely on the caller's locals
+    ''' starting at 0. ZRK, ZLK, ZRHAND, ZLHAND, HVCC, HVCWRITE, MojisizeL2, MJK and MXK are not
+    ''' used.
+    ''' </summary>
+    Public Sub Sub1_PGKotae3(ByRef SM1 As Single, ByRef SM2 As Single, ByRef IRE6 As Integer, ByRef SM3 As Single, ByRef SM4 As Single, ByRef MojisizeL As Single, ByRef YY As Integer, ByRef IRE11 As Integer, ByRef TT3() As Integer, ByRef HCHG As Double, ByRef XX As Double, ByRef ZRK As Double, ByRef ZRHAND As Double, ByRef ZC8K As Double, ByRef ZLK As Double, ByRef ZLHAND As Double, ByRef ZHFQK As Double, ByRef XX6 As Double, ByRef MASX As Double, ByRef ZQK As Double, ByRef SF8K As Integer, ByRef SI As Integer, ByRef ZHMAX As Integer, ByRef HVCC As Double, ByRef HVCWRITE As Double, ByRef MojisizeL2 As Double, ByRef IHYOJIKAI As Long, ByRef MJK As Double, ByRef MXK As Double)
+        Dim ICASELIST As Integer
+        Dim IC As Integer
+        Dim ICOLS As Integer
+        Dim IHFVCOL As Integer
+        Dim IVCOL As Integer
+        Dim ISINCOL As Integer
+
+        ' SM4 is the title row; SM3 becomes the table's left edge.
+        SM4 = CurrentValue
+        If IRE11 > 0 Then
+            ' The caller moves CurrentValue only when it starts a new line of ponds, so an
+            ' unchanged row on the same page means the same line, and the slot is the number of
+            ' tables already on it. That is the caller's own slot, and Xfx1/Xfx2 still hold the
+            ' previous table's frame it used for the title. CInt rounds as the caller's Integer
+            ' Ikasen does.
+            If IHYOJIKAI > 0 And SM1 = CurrentValue And SM2 = PrintRenderer.PrintPages.Count Then
+                SM3 = PageX1 + CInt(IHYOJIKAI * (Xfx2 - Xfx1 + 5))
+            Else
+                IHYOJIKAI = 0
+                ZHMAX = 0
+                SM3 = PageX1
+            End If
+            IHYOJIKAI = IHYOJIKAI + 1
+            SM1 = CurrentValue
+            SM2 = PrintRenderer.PrintPages.Count
+        Else
+            SM3 = PageX1
+        End If
+
+        ' Cases listed, with the caller's test: all with ICASEA1 = 1, only the one chosen by
+        ' PatternFactor with 2, and only computed ones (ISTCA = 1). A pond with no cases and an
+        ' infiltration pond (IUSUISINTO 2, QphTable 9) give one row from slot 1, as the flood
+        ' graph does, with no check or maximum row.
+        SF8K = 0
+        If IORIF(CurrentRow, ColumnIndex2) > 0 And Not (IUSUISINTO = 2 And QphTable(CurrentRow, ColumnIndex2) = 9) Then
+            ICASELIST = 1
+            For SI = 1 To IORIF(CurrentRow, ColumnIndex2)
+                If ICASEA1 = 1 Or (ICASEA1 = 2 And SI = PatternFactor(CurrentRow, ColumnIndex2)) Then
+                    If ISTCA(CurrentRow, ColumnIndex2, SI) = 1 And SF8K < UBound(TT3) Then
+                        SF8K = SF8K + 1
+                        TT3(SF8K) = SI
+                    End If
+                End If
+            Next
+        Else
+            ICASELIST = 0
+            SF8K = 1
+            TT3(1) = 1
+        End If
+
+        ' The level Hmax is checked against, as in the discharge table header.
+        HCHG = HeightLevel(CurrentRow, ColumnIndex2, IORSU(CurrentRow, ColumnIndex2) + 1)
+
+        ' Two header rows, names and symbols with units. Columns are numbered in order; an absent
+        ' optional column keeps 0. The trench column, when present, is the last, ICOLS + 1.
+        PRZERO()
+        Naiyo(2, 1) = " ケース "
+        Naiyo(3, 1) = ""
+        Naiyo(2, 2) = "  放流量  "
+        Naiyo(3, 2) = "Qomax(m3/s)"
+        Naiyo(2, 3) = "  水 位  "
+        Naiyo(3, 3) = "Hmax(m)"
+        ICOLS = 3
+        IHFVCOL = 0
+        If IHFV(CurrentRow, ColumnIndex2) = 1 Then
+            ICOLS = ICOLS + 1
+            IHFVCOL = ICOLS
+            Naiyo(2, ICOLS) = " 湛水面積 "
+            Naiyo(3, ICOLS) = "Fmax(m2)"
+        End If
+        ICOLS = ICOLS + 1
+        IVCOL = ICOLS
+        Naiyo(2, ICOLS) = "  貯留量  "
+        Naiyo(3, ICOLS) = "Vmax(m3)"
+        ISINCOL = 0
+        If ISIN(CurrentRow, ColumnIndex2) = 1 Or ISIN(CurrentRow, ColumnIndex2) = 2 Or ISIN(CurrentRow, ColumnIndex2) = 5 Then
+            ICOLS = ICOLS + 1
+            ISINCOL = ICOLS
+            Naiyo(2, ICOLS) = "  浸透量  "
+            Naiyo(3, ICOLS) = "Qosin(m3/s)"
+        End If
+        If IRE6 = 1 Then
+            Naiyo(2, ICOLS + 1) = " トレンチ空隙貯留量 "
+            Naiyo(3, ICOLS + 1) = "(m3)"
+        End If
+
+        ' YY is the last Naiyo row written; case rows start at row 4.
+        YY = 3
+        For SI = 1 To SF8K
+            ' With ITOSHI 2 the pond's level, area and volume are in slot 2 for every case, as in
+            ' the pond report.
+            If ITOSHI(CurrentRow, ColumnIndex2) = 2 Then
+                IC = 2
+            Else
+                IC = TT3(SI)
+            End If
+            YY = YY + 1
+            If ICASELIST = 1 Then
+                Naiyo(YY, 1) = "Case(" & TT3(SI) & ")"
+            Else
+                Naiyo(YY, 1) = "  -  "
+            End If
+            Naiyo(YY, 2) = format2(POMAX(CurrentRow, ColumnIndex2, TT3(SI)), SEIDOS)
+            Naiyo(YY, 3) = format2(PHMAX(CurrentRow, ColumnIndex2, IC), SEIDOSH)
+            If IHFVCOL > 0 Then
+                Naiyo(YY, IHFVCOL) = format2(PFMAX(CurrentRow, ColumnIndex2, IC), "#,###,##0.00")
+            End If
+            Naiyo(YY, IVCOL) = format2(PVMAX(CurrentRow, ColumnIndex2, IC), "#,###,##0.00")
+            If ISINCOL > 0 Then
+                Naiyo(YY, ISINCOL) = format2(POSIN(CurrentRow, ColumnIndex2, TT3(SI)), SEIDOS)
+            End If
+            If IRE6 = 1 Then
+                If IHVTrench(CurrentRow, ColumnIndex2, TT3(SI)) = 1 Then
+                    Naiyo(YY, ICOLS + 1) = format2(TrenchRVT(CurrentRow, ColumnIndex2, TT3(SI)), "#,###,##0.00")
+                Else
+                    Naiyo(YY, ICOLS + 1) = "-"
+                End If
+            End If
+
+            ' Running maxima over the listed cases for the maximum row.
+            If SI = 1 Or POMAX(CurrentRow, ColumnIndex2, TT3(SI)) > XX Then XX = POMAX(CurrentRow, ColumnIndex2, TT3(SI))
+            If SI = 1 Or PHMAX(CurrentRow, ColumnIndex2, IC) > ZHFQK Then ZHFQK = PHMAX(CurrentRow, ColumnIndex2, IC)
+            If SI = 1 Or PFMAX(CurrentRow, ColumnIndex2, IC) > ZC8K Then ZC8K = PFMAX(CurrentRow, ColumnIndex2, IC)
+            If SI = 1 Or PVMAX(CurrentRow, ColumnIndex2, IC) > MASX Then MASX = PVMAX(CurrentRow, ColumnIndex2, IC)
+            If SI = 1 Or POSIN(CurrentRow, ColumnIndex2, TT3(SI)) > ZQK Then ZQK = POSIN(CurrentRow, ColumnIndex2, TT3(SI))
+            If SI = 1 Or TrenchRVT(CurrentRow, ColumnIndex2, TT3(SI)) > XX6 Then XX6 = TrenchRVT(CurrentRow, ColumnIndex2, TT3(SI))
+
+            ' The check row under a case: the Over texts under Qomax and Hmax, or the limit they
+            ' keep to. Qc counts only between 0 and 100, as in the pond report, and with
+            ' SINTOMODEL set no level is checked.
+            If ICASELIST = 1 Then
+                If IOVER1(CurrentRow, ColumnIndex2, TT3(SI)) <> "" Or IOVER2(CurrentRow, ColumnIndex2, TT3(SI)) <> "" Or ISARA(CurrentRow, ColumnIndex2) <> 1 Or IHVTrench(CurrentRow, ColumnIndex2, TT3(SI)) = 1 Then
+                    YY = YY + 1
+                    Naiyo(YY, 1) = ""
+                    If IOVER1(CurrentRow, ColumnIndex2, TT3(SI)) <> "" Then
+                        Naiyo(YY, 2) = IOVER1(CurrentRow, ColumnIndex2, TT3(SI))
+                    ElseIf QC(CurrentRow, ColumnIndex2) > 0 And QC(CurrentRow, ColumnIndex2) < 100 Then
+                        Naiyo(YY, 2) = "≦Qc"
+                    Else
+                        Naiyo(YY, 2) = ""
+                    End If
+                    If IOVER2(CurrentRow, ColumnIndex2, TT3(SI)) <> "" Then
+                        Naiyo(YY, 3) = IOVER2(CurrentRow, ColumnIndex2, TT3(SI))
+                    ElseIf SINTOMODEL(CurrentRow, ColumnIndex2) = 0 Then
+                        Naiyo(YY, 3) = "≦HWL"
+                    Else
+                        Naiyo(YY, 3) = ""
+                    End If
+                End If
+            End If
+        Next
+
+        ' The maximum row, under the caller's condition for its extra row.
+        If ICASELIST = 1 And (SF8K > 1 Or (ICASEA1 = 1 And IORIF(CurrentRow, ColumnIndex2) > 1 And SF8K = 1 And CurrentRow < MIKEDAN)) Then
+            YY = YY + 1
+            Naiyo(YY, 1) = " 最 大 "
+            Naiyo(YY, 2) = format2(XX, SEIDOS)
+            Naiyo(YY, 3) = format2(ZHFQK, SEIDOSH)
+            If IHFVCOL > 0 Then
+                Naiyo(YY, IHFVCOL) = format2(ZC8K, "#,###,##0.00")
+            End If
+            Naiyo(YY, IVCOL) = format2(MASX, "#,###,##0.00")
+            If ISINCOL > 0 Then
+                Naiyo(YY, ISINCOL) = format2(ZQK, SEIDOS)
+            End If
+            If IRE6 = 1 Then
+                Naiyo(YY, ICOLS + 1) = format2(XX6, "#,###,##0.00")
+            End If
+        End If
+
+        ' One table with a frame: the header group and the body group.
+        Itate = 2
+        TATEP(1) = 2
+        TATEP(2) = YY - 3
+        CurrentValue = SM4 + 1
+        DrawTable(SM3, 0, 0, MojisizeL, 0, 0, False, Nothing)
+
+        ' The summary line right below the table.
+        CurrentValue = SM4 + 1 + TATEP(1) + TATEP(2)
+        ttl = "Qimax=" & format2(PCMAX(CurrentRow, ColumnIndex2), SEIDOS) & "(m3/s)"
+        If QC(CurrentRow, ColumnIndex2) > 0 And QC(CurrentRow, ColumnIndex2) < 100 Then
+            ttl = ttl & "  Qc=" & format2(QC(CurrentRow, ColumnIndex2), SEIDOS) & "(m3/s)"
+        End If
+        If SINTOMODEL(CurrentRow, ColumnIndex2) = 0 Then
+            ttl = ttl & "  HWL=" & format2(HCHG, "###0.000") & "(m)"
+        End If
+        PrnTani(SM3, PageY1 + CurrentValue * 5, 0, ttl, 0, MojisizeL, 0)
+
+        If IRE11 > 0 Then
+            If ZHMAX < TATEP(1) + TATEP(2) + 1 Then
+                ZHMAX = TATEP(1) + TATEP(2) + 1
+            End If
+            If CurrentRow = MIKEDAN And ColumnIndex2 = MikeRowCounts(MIKEDAN) Then
+                CurrentValue = SM4 + ZHMAX
+            Else
+                CurrentValue = SM4
+            End If
+        End If
+    End Sub
 End Module
 End Namespace

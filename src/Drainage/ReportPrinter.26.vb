@@ -240,5 +240,10 @@ Partial Module ReportPrinter
         End If
     End Sub
 
+    ' The two-argument form is PrintRenderer's; this module's own one above hides it.
+    Public Sub PrintWrappedTitle(ByVal JJ4 As String, ByVal Hed As Single)
+        PrintRenderer.PrintWrappedTitle(JJ4, Hed)
+    End Sub
+
 End Module
 End Namespace

@@ -2,6 +2,10 @@ Option Strict Off
 Option Explicit On
 Namespace Drainage
 Partial Module ReportPrinter
+		' The code writes 1 for a setting that is on.
+		Private Enum Flag
+			[ON] = 1
+		End Enum
 		''' <summary>
 		''' Prints the outflow table for the current stage and case: title lines first, then blocks
 		''' of rows laid side by side and continued on new pages.

@@ -31,7 +31,7 @@ Partial Module ReportPrinter
         Dim SEIDOSH As String
         Dim I As Integer
         If DrainageState.PCSD(DrainageState.MIKEDAN, 2) <> 0 Then
-            I = InStr(1, DrainageState.PCSD(DrainageState.MIKEDAN, 2), ".") - 2
+            I = InStr(1, CStr(DrainageState.PCSD(DrainageState.MIKEDAN, 2)), ".") - 2
             If I < 0 Then I = I + 2
             Dim str2 As String
             str2 = "#"

@@ -79,7 +79,7 @@ Partial Module ReportPrinter
                 x1 = (105 * XGIKU)
                 y1 = (CellOffsetY(_columnIndex) - 4) * YGIKU
                 p2 = New Point(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(x1), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(y1))
-                g.DrawString(CellFlags(_columnIndex), Draw_Font2, Brushes.Black, p2)
+                g.DrawString(DrainageState.CellFlags(_columnIndex), Draw_Font2, Brushes.Black, p2)
                 x1 = (50 * XGIKU)
                 y1 = (CellOffsetY(_columnIndex) - 4) * YGIKU
                 p2 = New Point(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(x1), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(y1))
@@ -623,10 +623,10 @@ A_1580:
                 ' with units 0 and 0.25 and Fa = 45 give U4 = 0.125. Equal flags skip the step, so
                 ' U4 keeps its previous value.
                 For _columnIndex = 2 To 35
-                    If (Fa <= CellFlags(_columnIndex - 1) And Fa >= CellFlags(_columnIndex)) Then
-                        If CellFlags(_columnIndex - 1) - CellFlags(_columnIndex) = 0 Then
+                    If (Fa <= DrainageState.CellFlags(_columnIndex - 1) And Fa >= DrainageState.CellFlags(_columnIndex)) Then
+                        If DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex) = 0 Then
                         Else
-                            U4 = ((CellUnits(_columnIndex) - CellUnits(_columnIndex - 1)) * (CellFlags(_columnIndex - 1) - Fa) + CellUnits(_columnIndex - 1) * (CellFlags(_columnIndex - 1) - CellFlags(_columnIndex))) / (CellFlags(_columnIndex - 1) - CellFlags(_columnIndex))  '2010/07/23END
+                            U4 = ((CellUnits(_columnIndex) - CellUnits(_columnIndex - 1)) * (DrainageState.CellFlags(_columnIndex - 1) - Fa) + CellUnits(_columnIndex - 1) * (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))) / (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))  '2010/07/23END
                         End If
                         Y = (350 - ((U4 - U0) / 0.1 * Vv))
                         GoTo A_4760

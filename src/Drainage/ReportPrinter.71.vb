@@ -173,10 +173,10 @@ Partial Module ReportPrinter
     End Structure
 
     Private Class WidthEntry
-        Public Num As Integer
+        Public Leftcol As Integer
         Public Width As Double
         Sub New(ByVal ANum As Integer, ByVal AWidth As Double)
-            Num = ANum
+            Leftcol = ANum
             Width = AWidth
         End Sub
     End Class

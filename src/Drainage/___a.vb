@@ -532,9 +532,10 @@ Partial Module DrainageState
 	End Function
 
 	''' <summary>
-	''' SETERASE = 1 allocates fresh zeroed arrays and discards any earlier results. Any other value
-	''' shrinks every array to one element and clears RYNAME and FilePath. Bounds are inclusive and
-	''' the analysis indexes from 1, so 30 rows and 200 columns are the limits.
+	''' SETERASE = 1 allocates fresh zeroed arrays, but for the Gumbel table, and discards any
+	''' earlier results. Any other value shrinks every array to one element and clears RYNAME and
+	''' FilePath. Bounds are inclusive and the analysis indexes from 1, so 30 rows and 200 columns
+	''' are the limits.
 	''' </summary>
 	Sub ResizeArrays(ByVal SETERASE As Single)
 		If SETERASE = 1 Then
@@ -601,6 +602,20 @@ Partial Module DrainageState
 			ReDim CSS(35) '2003.5.9
 			ReDim CellUnitScale(30) '2003.5.9
 			ReDim CellOffsetX(30) '2003.5.9
+			' Gumbel's reduced mean and deviation for the sample sizes KSUB2 looks up: 10 to 60
+			' years, then every 10 up to 200. Each is the mean and the population deviation of
+			' -ln(-ln(i / (n + 1))) for i = 1 to n.
+			For TableRow As Integer = 1 To 65
+				Dim SampleSize As Integer = If(TableRow <= 51, TableRow + 9, 60 + (TableRow - 51) * 10)
+				Dim SumY As Double = 0, SumYY As Double = 0
+				For Rank As Integer = 1 To SampleSize
+					Dim Reduced As Double = -Math.Log(-Math.Log(Rank / (SampleSize + 1)))
+					SumY += Reduced : SumYY += Reduced * Reduced
+				Next
+				PlaceholderCounts(TableRow) = SampleSize
+				ReducedMeans(TableRow) = SumY / SampleSize
+				ReducedDeviations(TableRow) = Math.Sqrt(SumYY / SampleSize - (SumY / SampleSize) ^ 2)
+			Next
 		Else
 			RYNAME = ""
 			FilePath = ""
