@@ -86,11 +86,11 @@ Partial Module DrainageState
         Dim i As Integer
         Dim SI3 As String
         BaseName = "" : Extension = ""
-        ' Splits after the last "\" or ":", so "C:\a\b.dat" gives "C:\a\" and "b.dat". With
-        ' neither character present both stay empty.
+        ' Splits after the last "\" or ":" or the platform's separator, so "C:\a\b.dat" gives
+        ' "C:\a\" and "b.dat". With none of them present both stay empty.
         For i = Len(DirDName) To 1 Step -1
             SI3 = Mid(DirDName, i, 1)
-            If SI3 = ":" OrElse SI3 = "\" Then
+            If SI3 = ":" OrElse SI3 = "\" OrElse SI3 = IO.Path.DirectorySeparatorChar Then
                 BaseName = Left(DirDName, i) : Extension = Mid(DirDName, i + 1)
                 Exit For
             End If

@@ -199,6 +199,8 @@ Public Class Base
             If MessageBox.Show("入力データファイルが指定されていません。保存しますか？", My.Application.Info.Title,
                        MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                 rtn = ShowSaveAsDialog()
+                SaveFilePath = rtn
+                UpdateTitle()
             End If
         Else
             Dim FnameData As New List(Of FileData)

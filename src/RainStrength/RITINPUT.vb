@@ -301,6 +301,8 @@ Public Class RitInput
     End Function
 
     Public Sub ReportInvalidDate(ByVal ISEINOSUB As Integer)
+        MsgBox("継続時間" & DrainageState.CategoryIndex(DrainageState.IJKN) & DrainageState.ITANIS & "の" & DrainageState.III1 & "番目の" & vbCrLf & _
+               "年月日 " & DrainageState.NENS(DrainageState.IJKN, DrainageState.III1) & " は入力できません")
     End Sub
 
     ''' <summary>

@@ -1,0 +1,49 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives modal screens and message boxes from a test: each window that opens while Start runs
+''' is handed, in order, to the next answer, which reads it and closes it.
+''' </summary>
+Module ScreenDriver
+
+    Sub Drive(Start As Action, ParamArray Answers As Action(Of Form)())
+        Dim Pending As New Queue(Of Action(Of Form))(Answers)
+        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim Ticker As New Timer With {.Interval = 100}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim Opened = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso Not Known.Contains(f))
+                                    If Opened Is Nothing OrElse Pending.Count = 0 Then Exit Sub
+                                    Known.Add(Opened)
+                                    ' Posted, so the tick ends and the timer goes on while the answer
+                                    ' waits in a window of its own.
+                                    Dim Reply = Pending.Dequeue()
+                                    Opened.BeginInvoke(Sub() Reply(Opened))
+                                End Sub
+        Ticker.Start()
+        Try
+            Start()
+        Finally
+            Ticker.Dispose()
+        End Try
+        Assert.Empty(Pending)
+    End Sub
+
+    ''' <summary>
+    ''' All text a message box holds, caption and message.
+    ''' </summary>
+    Function MessageText(Box As Form) As String
+        Return Box.Text & " " & String.Join(" ", Box.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
+            Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(Box))))
+    End Function
+
+    ''' <summary>
+    ''' Closes a message box with the given answer.
+    ''' </summary>
+    Function Answer(Result As DialogResult, Optional Seen As List(Of String) = Nothing) As Action(Of Form)
+        Return Sub(Box)
+                   If Seen IsNot Nothing Then Seen.Add(MessageText(Box))
+                   Box.DialogResult = Result
+               End Sub
+    End Function
+
+End Module

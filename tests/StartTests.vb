@@ -1,0 +1,111 @@
+Imports System.IO
+
+''' <summary>
+''' The top screen: New, Open, the title and name, and the input screen that follows.
+''' </summary>
+Public Class StartTests
+
+    ''' <summary>
+    ''' A copy of the test file, so a save in place leaves the original alone.
+    ''' </summary>
+    Private Shared Function CopyOfData() As String
+        Dim Source = Path.Combine(Path.GetDirectoryName(New Uri(GetType(StartTests).Assembly.CodeBase).LocalPath), "data", "talbot3x15.rid")
+        Dim Target = Path.Combine(Path.GetTempPath(), "starttests.rid")
+        File.Copy(Source, Target, True)
+        Return Target
+    End Function
+
+    Private Shared Function Column(Grid As DataGridView, Index As Integer) As String()
+        Return Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(Index).Value)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub OpenShowsTheFileInTheInputGrids()
+        Dim Durations() As String = Nothing, Dates() As String = Nothing, Rain() As String = Nothing
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Dim FileName = CopyOfData()
+            Menu.OpenData(FileName)
+            Assert.Equal(FileName, SaveFilePath)
+            Assert.EndsWith("starttests.rid", Menu.Text)
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen)
+                      Dim Input = DirectCast(Screen, RitInput)
+                      Durations = Column(Input.DurationGrid, 1)
+                      Dates = Column(Input.RainfallGrid, 1)
+                      Rain = Column(Input.RainfallGrid, 2)
+                      Input.Command20.PerformClick()
+                  End Sub)
+            Assert.True(Menu.Visible)
+        End Using
+        Assert.Equal({"10", "30", "60"}, Durations)
+        Assert.Equal(15, Dates.Length)
+        Assert.Equal("2001.07.01", Dates(0))
+        Assert.Equal("12.5", Rain(0))
+    End Sub
+
+    <Fact>
+    Public Sub NewClearsTheInput()
+        Dim Durations() As String = Nothing, Dates() As String = Nothing
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Menu.CommandNew.PerformClick()
+            Assert.Equal("", Menu.TitleBox.Text)
+            Assert.Equal("", SaveFilePath)
+            ' Back asks to save data that has no file; the answer is No.
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen)
+                      Dim Input = DirectCast(Screen, RitInput)
+                      Durations = Column(Input.DurationGrid, 1)
+                      Dates = Column(Input.RainfallGrid, 1)
+                      Input.Command20.PerformClick()
+                  End Sub,
+                  Answer(DialogResult.No))
+        End Using
+        Assert.All(Durations, Sub(d) Assert.Equal("0", d))
+        ' RitZeronull stores 0 in the String array of dates, so they read "0".
+        Assert.All(Dates, Sub(d) Assert.Equal("0", d))
+    End Sub
+
+    <Fact>
+    Public Sub TitleAndNameAreSavedAndReadBack()
+        Dim FileName = CopyOfData()
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(FileName)
+            Menu.TitleBox.Text = "新しい題名"
+            Menu.NameBox.Text = "新しい件名"
+            ' Back from the input screen saves in place, with no question.
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen) DirectCast(Screen, RitInput).Command20.PerformClick())
+            Menu.CommandNew.PerformClick()
+            Menu.OpenData(FileName)
+            Assert.Equal("新しい題名", Menu.TitleBox.Text)
+            Assert.Equal("新しい件名", Menu.NameBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefusedDateIsReported()
+        Dim Seen As New List(Of String)
+        Dim Accepted As Boolean = True
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen)
+                      Dim Input = DirectCast(Screen, RitInput)
+                      IJKN = 1 : III1 = 3
+                      NENS(1, 3) = "12345"
+                      Accepted = Input.NMDseiri(1)
+                      Input.Command20.PerformClick()
+                  End Sub,
+                  Answer(DialogResult.OK, Seen))
+        End Using
+        Assert.False(Accepted)
+        Assert.Contains("継続時間10分の3番目の", Seen.Single())
+        Assert.Contains("年月日 12345 は入力できません", Seen.Single())
+    End Sub
+
+End Class
