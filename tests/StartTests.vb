@@ -1,19 +1,7 @@
-Imports System.IO
-
 ''' <summary>
 ''' The top screen: New, Open, the title and name, and the input screen that follows.
 ''' </summary>
 Public Class StartTests
-
-    ''' <summary>
-    ''' A copy of the test file, so a save in place leaves the original alone.
-    ''' </summary>
-    Private Shared Function CopyOfData() As String
-        Dim Source = Path.Combine(Path.GetDirectoryName(New Uri(GetType(StartTests).Assembly.CodeBase).LocalPath), "data", "talbot3x15.rid")
-        Dim Target = Path.Combine(Path.GetTempPath(), "starttests.rid")
-        File.Copy(Source, Target, True)
-        Return Target
-    End Function
 
     Private Shared Function Column(Grid As DataGridView, Index As Integer) As String()
         Return Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(Index).Value)).ToArray()
@@ -27,7 +15,7 @@ Public Class StartTests
             Dim FileName = CopyOfData()
             Menu.OpenData(FileName)
             Assert.Equal(FileName, SaveFilePath)
-            Assert.EndsWith("starttests.rid", Menu.Text)
+            Assert.EndsWith("screentests.rid", Menu.Text)
             Drive(Sub() Menu.CommandInput.PerformClick(),
                   Sub(Screen)
                       Dim Input = DirectCast(Screen, RitInput)

@@ -1,8 +1,9 @@
 Namespace RainStrength
 ''' <summary>
 ''' Preview and print of the report Ritprint sets up. The pages are built once, on opening, by
-''' PrinterKoumoku into PrintPages; each holds its items in 1/100 inch of the paper. Back answers
-''' Cancel, Next answers Abort.
+''' PrinterKoumoku into PrintPages; each holds its items in points (1/72 inch) of the paper and is
+''' printed with the page unit Point, where Mono places text and lines alike. Back answers Cancel,
+''' Next answers Abort.
 ''' </summary>
 Public Class KPrinter
 
@@ -42,8 +43,8 @@ Public Class KPrinter
         PageMaxVerticalPosition = PageY2
         TankaMarginTop = PageY1
         NowPictureBox.Font = New Font(PFontName, 10)
-        ' A picture box the size of the paper makes each page's scale 1: items stay in 1/100 inch.
-        PictureBoxSize = New Size(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(PaperW * 56.7), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(PaperH * 56.7))
+        ' A picture box of 72/100 the paper's size scales the items from 1/100 inch to points.
+        PictureBoxSize = New Size(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(PaperW * 56.7 * 0.72), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(PaperH * 56.7 * 0.72))
         PrintPages.Clear()
         curNum = 1
         PrintNewPage()
@@ -63,14 +64,14 @@ Public Class KPrinter
     End Sub
 
     ''' <summary>
-    ''' Draws one page into the preview, IPreOkisa times the paper's size in 1/100 inch.
+    ''' Draws one page into the preview, IPreOkisa times the paper's size in points.
     ''' </summary>
     Private Sub ShowPage(Index As Integer)
         ShownPage = Math.Max(0, Math.Min(Index, PrintPages.Count - 1))
         PageLabel.Text = (ShownPage + 1) & " / " & PrintPages.Count
         If Not PreviewPanel.Visible Then Exit Sub
-        Dim Img As New Bitmap(CInt(100 * IPreOkisa * MMToInch(PaperW)), CInt(100 * IPreOkisa * MMToInch(PaperH)))
-        Img.SetResolution(100 * IPreOkisa, 100 * IPreOkisa)
+        Dim Img As New Bitmap(CInt(72 * IPreOkisa * MMToInch(PaperW)), CInt(72 * IPreOkisa * MMToInch(PaperH)))
+        Img.SetResolution(72 * IPreOkisa, 72 * IPreOkisa)
         PrintPages(ShownPage).PrintPage(Img, IPreOkisa)
         If PreviewBox.Image IsNot Nothing Then PreviewBox.Image.Dispose()
         PreviewBox.Image = Img
@@ -86,6 +87,7 @@ Public Class KPrinter
             InitPrintDocument(PD)
             Dim Index As Integer = 0
             AddHandler PD.PrintPage, Sub(s As Object, ev As Printing.PrintPageEventArgs)
+                                         ev.Graphics.PageUnit = GraphicsUnit.Point
                                          PrintPages(Index).PrintPage(ev)
                                          Index += 1
                                          ev.HasMorePages = Index < PrintPages.Count

@@ -223,11 +223,12 @@ Public Class PrintData
         ' Items are drawn by kind: strings, lines, circles, rectangles, then polygons. A later
         ' kind overlaps an earlier one, whatever order the calls came in.
         For Each w In StrDataList
-            Dim gs As Drawing2D.GraphicsState = g.Save()
             If w.RotateFlag Then
                 ' The rotation is about the page origin, not about the text location. The location
                 ' is therefore read in the rotated space. Restore returns the following items to
-                ' the unrotated space.
+                ' the unrotated space. Only a rotated string saves the state, so every Save has
+                ' its Restore.
+                Dim gs As Drawing2D.GraphicsState = g.Save()
                 g.RotateTransform(w.Rotate) '回転する
                 g.DrawString(w.Text, w.Font, w.Brush, w.Location, dstFmt)
                 g.Restore(gs)
@@ -282,8 +283,8 @@ Public Class PrintData
         dstFmt.HotkeyPrefix = Drawing.Text.HotkeyPrefix.Show
 
         For Each w In StrDataList
-            Dim gs As Drawing2D.GraphicsState = g.Save()
             If w.RotateFlag Then
+                Dim gs As Drawing2D.GraphicsState = g.Save()
                 g.RotateTransform(w.Rotate) '回転する
                 g.DrawString(w.Text, w.Font, w.Brush, w.GetPoint(Magnification), dstFmt)
                 g.Restore(gs)

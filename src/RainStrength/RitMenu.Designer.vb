@@ -90,6 +90,7 @@ Partial Class RitMenu
         Me.Controls.Add(Me.CommandOpen)
         Me.Controls.Add(Me.CommandInput)
         Me.Name = "RitMenu"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

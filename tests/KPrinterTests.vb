@@ -1,0 +1,121 @@
+''' <summary>
+''' The report from the top screen through input, results and report settings to KPrinter: its
+''' pages, their numbers, printing to the stand-in printer (a CUPS queue writing PDF files into
+''' ~/PDF) and the missing PDF writer.
+''' </summary>
+Public Class KPrinterTests
+
+    ''' <summary>
+    ''' Opens the test file and walks to KPrinter as a user does; Settings runs on Ritprint before
+    ''' its button "PDF出力と印刷", Report on KPrinter before its back button. Every screen then
+    ''' goes back to the top screen. More answers windows Report opens.
+    ''' </summary>
+    Private Shared Sub WithReport(Settings As Action(Of Ritprint), Report As Action(Of KPrinter), ParamArray More As Action(Of Form)())
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Dim Answers As New List(Of Action(Of Form)) From {
+                Sub(f) Back(f, DirectCast(f, RitInput).Command21, DirectCast(f, RitInput).Command20),
+                Sub(f) Back(f, DirectCast(f, Ritkotae).Command21, DirectCast(f, Ritkotae).Command20),
+                Sub(f)
+                    Settings(DirectCast(f, Ritprint))
+                    Back(f, DirectCast(f, Ritprint).Command21, DirectCast(f, Ritprint).Command20)
+                End Sub,
+                Sub(f)
+                    Report(DirectCast(f, KPrinter))
+                    DirectCast(f, KPrinter).Command20.PerformClick()
+                End Sub}
+            Answers.AddRange(More)
+            Drive(Sub() Menu.CommandInput.PerformClick(), Answers.ToArray())
+            Assert.True(Menu.Visible)
+        End Using
+        Assert.Equal(0, IPICPRN)
+    End Sub
+
+    Private Shared Sub Back(Screen As Form, NextButton As Button, BackButton As Button)
+        NextButton.PerformClick()
+        Assert.True(Screen.Visible)
+        BackButton.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub SectionSwitchedOffGivesFewerPages()
+        Dim AllPages, Fewer As Integer
+        WithReport(Sub(Settings) Settings.Option13_1.Checked = True, Sub(Report) AllPages = PrintPages.Count)
+        ' Section 2 is the raw data list.
+        WithReport(Sub(Settings) Settings.Option14_1.Checked = True, Sub(Report) Fewer = PrintPages.Count)
+        Assert.True(AllPages > 5, AllPages.ToString())
+        Assert.True(Fewer < AllPages, Fewer & " of " & AllPages)
+    End Sub
+
+    <Fact>
+    Public Sub PdfButtonReportsTheMissingWriter()
+        Dim Seen As New List(Of String)
+        WithReport(Sub(Settings)
+                   End Sub,
+                   Sub(Report) Report.CommandPDF.PerformClick(),
+                   Answer(DialogResult.OK, Seen))
+        Assert.Contains(ErrorMessages.ERR_001(1), Seen.Single())
+    End Sub
+
+    ''' <summary>
+    ''' Prints all pages through the print dialog and returns the text of each page of the PDF the
+    ''' stand-in printer writes.
+    ''' </summary>
+    Private Shared Function PrintedPages(Numbered As Boolean, ByRef Pages As Integer) As String()
+        Dim Folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Before = If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder), {})
+        Dim Count As Integer
+        WithReport(Sub(Settings)
+                       If Numbered Then Settings.Option5.Checked = True Else Settings.Option6.Checked = True
+                       ' Numbers start on page 2 with 5.
+                       IKAISHIPAGE = 2 : IPAGENO = 5
+                   End Sub,
+                   Sub(Report)
+                       Count = PrintPages.Count
+                       Report.CommandPrint.PerformClick()
+                   End Sub,
+                   Sub(Dialog) Dialog.AcceptButton.PerformClick())
+        Pages = Count
+        Dim Written As String = Nothing
+        For Wait = 1 To 120
+            Written = If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder).Except(Before).FirstOrDefault(), Nothing)
+            If Written IsNot Nothing AndAlso New IO.FileInfo(Written).Length > 0 Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.NotNull(Written)
+        Threading.Thread.Sleep(1000)
+        Dim Tool = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdftotext", "-layout """ & Written & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim Text = Tool.StandardOutput.ReadToEnd()
+        Tool.WaitForExit()
+        Return Text.Split(ChrW(12)).Take(Count).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Whether a line of the page text is the page number "- N -" (the spaces may be lost).
+    ''' </summary>
+    Private Shared Function Numbered(Page As String, Number As String) As Boolean
+        Return Text.RegularExpressions.Regex.IsMatch(Page, "^\s*-\s*" & Number & "\s*-\s*$", Text.RegularExpressions.RegexOptions.Multiline)
+    End Function
+
+    <Fact>
+    Public Sub PrintWritesEveryPageNumberedFromTheStartPage()
+        Dim Count As Integer
+        Dim Pages = PrintedPages(True, Count)
+        Assert.Equal(Count, Pages.Length)
+        Assert.Contains("確率雨量・降雨強度式の計算", Pages(0))
+        Assert.Contains("Talbot sample", Pages(0))
+        Assert.False(Numbered(Pages(0), "\d+"))
+        Assert.True(Numbered(Pages(1), "5"))
+        Assert.True(Numbered(Pages(Count - 1), CStr(Count + 3)))
+    End Sub
+
+    <Fact>
+    Public Sub NoPageNumbersUnlessAsked()
+        Dim Count As Integer
+        Dim Pages = PrintedPages(False, Count)
+        Assert.Equal(Count, Pages.Length)
+        Assert.False(Numbered(Pages(1), "\d+"))
+    End Sub
+
+End Class
