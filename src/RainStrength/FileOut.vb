@@ -116,19 +116,17 @@ Public Class fileout
     Public Sub RitWrite() ' 降雨強度式書き込み
 
         SDIR = ""
-        ColumnIndex = InStr(1, FilePath, ".")
-        ' Keeps everything up to and including the first dot anywhere in the path and adds "rid",
-        ' so "C:\work\a.dat" becomes "C:\work\a.rid".
-        FilePath = Mid(FilePath, 1, ColumnIndex) & "rid"
+        ' Only the file's own extension becomes "rid", so "C:\a.b\c.dat" becomes "C:\a.b\c.rid".
+        FilePath = Path.ChangeExtension(FilePath, "rid")
         RNAME = FilePath
         ColumnIndex = Len(FilePath)
-        ' Scans from the end for the last ":" or "\" and splits the path there. "C:\work\a.rid"
-        ' gives RDIR "C:\work\" (separator kept) and RNAME "a.rid". With neither character, RDIR
-        ' keeps its old value and RNAME stays the whole path.
+        ' Scans from the end for the last ":" or "\" or the platform's separator and splits the path
+        ' there. "C:\work\a.rid" gives RDIR "C:\work\" (separator kept) and RNAME "a.rid". With none
+        ' of them, RDIR keeps its old value and RNAME stays the whole path.
         Do While ColumnIndex >= 1
             Dim C1 As String
             C1 = Mid(FilePath, ColumnIndex, 1)
-            If C1 = ":" OrElse C1 = "\" Then
+            If C1 = ":" OrElse C1 = "\" OrElse C1 = Path.DirectorySeparatorChar Then
                 RDIR = Strings.Left(FilePath, ColumnIndex)
                 RNAME = Mid(FilePath, ColumnIndex + 1)
                 Exit Do
@@ -136,7 +134,7 @@ Public Class fileout
             ColumnIndex = ColumnIndex - 1
         Loop
         TitleText = TitlePrefix & "  " & RNAME
-        Text = GZ9
+        Text = TitleText
         'SQL使用せずにデータ保存（シーケンシャル)
         SaveData(GetRitPath(), New String() {RDIR, RNAME})
 

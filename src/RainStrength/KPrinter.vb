@@ -2,8 +2,8 @@ Namespace RainStrength
 ''' <summary>
 ''' Preview and print of the report Ritprint sets up. The pages are built once, on opening, by
 ''' PrinterKoumoku into PrintPages; each holds its items in points (1/72 inch) of the paper and is
-''' printed with the page unit Point, where Mono places text and lines alike. Back answers Cancel,
-''' Next answers Abort.
+''' printed with the page unit Point, where Mono places text and lines alike. Back answers Cancel;
+''' Next goes on to fileout and answers what it does.
 ''' </summary>
 Public Class KPrinter
 
@@ -134,7 +134,12 @@ Public Class KPrinter
     End Sub
 
     Private Sub Command21_Click(sender As Object, e As EventArgs) Handles Command21.Click
-        DialogResult = DialogResult.Abort
+        ' Next saves the input in fileout, hiding this screen. Its TOP (Abort) is passed on to the
+        ' top screen; its back (Cancel), or any other result, returns to Ritprint.
+        Using Fm As New fileout()
+            Visible = False
+            DialogResult = If(Fm.ShowDialog(Me) = DialogResult.Abort, DialogResult.Abort, DialogResult.Cancel)
+        End Using
     End Sub
 End Class
 End Namespace
