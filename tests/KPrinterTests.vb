@@ -108,6 +108,8 @@ Public Class KPrinterTests
         Assert.False(Numbered(Pages(0), "\d+"))
         Assert.True(Numbered(Pages(1), "5"))
         Assert.True(Numbered(Pages(Count - 1), CStr(Count + 3)))
+        ' The exceedance graph stands on its probability paper, labelled from 5000 years (99.98 %).
+        Assert.Contains(Pages, Function(p) p.Contains("超過確率図") AndAlso p.Contains("99.98") AndAlso p.Contains("5000"))
     End Sub
 
     <Fact>

@@ -532,10 +532,10 @@ Partial Module DrainageState
 	End Function
 
 	''' <summary>
-	''' SETERASE = 1 allocates fresh zeroed arrays, but for the Gumbel table, and discards any
-	''' earlier results. Any other value shrinks every array to one element and clears RYNAME and
-	''' FilePath. Bounds are inclusive and the analysis indexes from 1, so 30 rows and 200 columns
-	''' are the limits.
+	''' SETERASE = 1 allocates fresh zeroed arrays, but for the Gumbel table and the probability
+	''' paper, and discards any earlier results. Any other value shrinks every array to one element
+	''' and clears RYNAME and FilePath. Bounds are inclusive and the analysis indexes from 1, so 30
+	''' rows and 200 columns are the limits.
 	''' </summary>
 	Sub ResizeArrays(ByVal SETERASE As Single)
 		If SETERASE = 1 Then
@@ -615,6 +615,25 @@ Partial Module DrainageState
 				PlaceholderCounts(TableRow) = SampleSize
 				ReducedMeans(TableRow) = SumY / SampleSize
 				ReducedDeviations(TableRow) = Math.Sqrt(SumYY / SampleSize - (SumY / SampleSize) ^ 2)
+			Next
+			' The probability paper of the exceedance graphs, rows from top to bottom: return period T
+			' and non-exceedance F (%), its standard normal variate U to two decimals, as U0 = -3.09 of
+			' the bottom row, and its height 350 - (U + 3.09) / 0.1 * 5, the scale the curves are drawn
+			' to. CSS marks the 25 rows of RITT's periods, in RITT's order, for the Gumbel points (the
+			' bottom row stands for 1 year); CellNumbers 1 draws a row's line and labels. Columns are 1
+			' to 1000 mm at log10 of the value.
+			Dim PaperT() As Single = {5000, 1000, 500, 400, 300, 250, 200, 150, 100, 80, 60, 50, 40, 30, 25, 20, 15, 10, 9, 8, 7, 6, 5, 4, 3, 2, 1.67!, 1.43!, 1.25!, 1.11!, 1.05!, 1.02!, 1.01!, 1.005!, 1}
+			Dim PaperF() As Single = {99.98!, 99.9!, 99.8!, 99.75!, 99.667!, 99.6!, 99.5!, 99.333!, 99, 98.75!, 98.333!, 98, 97.5!, 96.667!, 96, 95, 93.333!, 90, 88.889!, 87.5!, 85.714!, 83.333!, 80, 75, 66.667!, 50, 40, 30, 20, 10, 5, 2, 1, 0.5!, 0.1!}
+			Dim PaperX() As Single = {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 12, 14, 16, 18, 20, 25, 30, 35, 40, 50, 70, 100, 120, 150, 200, 250, 300, 400, 500, 1000}
+			For PaperRow As Integer = 1 To 35
+				CellTypes(PaperRow) = PaperT(PaperRow - 1) : CellFlags(PaperRow) = PaperF(PaperRow - 1)
+				CellUnits(PaperRow) = Math.Round(Math.Sign(PaperF(PaperRow - 1) - 50) * SolveRitU1(Math.Abs(PaperF(PaperRow - 1) / 100 - 0.5)), 2)
+				CellOffsetY(PaperRow) = 350 - (CellUnits(PaperRow) + 3.09) / 0.1 * 5
+				CSS(PaperRow) = If(PaperRow < 3 Or (PaperRow > 26 And PaperRow < 35), 0, 1)
+				CellNumbers(PaperRow) = If(Array.IndexOf({1, 2, 9, 12, 16, 18, 23, 26, 28, 30, 33, 35}, PaperRow) >= 0, 1, 0)
+			Next
+			For PaperColumn As Integer = 1 To 30
+				CellUnitScale(PaperColumn) = PaperX(PaperColumn - 1) : CellOffsetX(PaperColumn) = Math.Log10(PaperX(PaperColumn - 1))
 			Next
 		Else
 			RYNAME = ""

@@ -192,6 +192,10 @@ Public Class Ritkotae
         Picture3.Width = VB6.TwipsToPixelsX(8300)
         Picture3.Height = VB6.TwipsToPixelsY(5860)
         Picture3.BackColor = Color.White
+        ' Twips per plot unit of both graphs: the intensity axis, 300 twips + 640 units, spans the
+        ' 8300 twips, and 350 units end the axes above the captions drawn at 5500 twips.
+        DrainageState.XGIKU = 12.5
+        DrainageState.YGIKU = 15
 
         '　雨量強度関連
         LblRainfallIntensityResult.Text = "降雨強度結果(T:" & DrainageState.ITANIS & ")"
