@@ -33,7 +33,7 @@ Public Class KPrinter
     ''' the report. IPICPRN is 1 only while the pages are built, so the screen graphs of Ritkotae
     ''' stay on screen.
     ''' </summary>
-    Friend Sub BuildPages()
+    Private Sub BuildPages()
         PaperW = If(IyoshiTY = 1, 210, 297)
         PaperH = If(IyoshiTY = 1, 297, 210)
         PageX1 = 20 : PageY1 = 15
@@ -80,7 +80,7 @@ Public Class KPrinter
     ''' <summary>
     ''' Prints every page on the named printer.
     ''' </summary>
-    Friend Sub PrintTo(PrinterName As String)
+    Private Sub PrintTo(PrinterName As String)
         Using PD As New Printing.PrintDocument()
             PD.PrinterSettings.PrinterName = PrinterName
             PD.DocumentName = Text
