@@ -21,8 +21,8 @@ Public Class KPrinter
     Private Sub KPrinter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Icon = My.Resources.SuperRIT_32
         BuildPages()
-        ' Preview only when asked; IPreOkisa is its magnification, 0 meaning unset.
-        If PreViewFlag = 0 Then PreViewFlag = 1
+        ' Preview only when asked (Ritprint defaults PreViewFlag to 1); IPreOkisa is its
+        ' magnification, 0 meaning unset.
         If IPreOkisa = 0 Then IPreOkisa = 1
         PreviewPanel.Visible = (PreViewFlag = 1)
         ShowPage(0)
