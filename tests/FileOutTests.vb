@@ -3,8 +3,6 @@
 ''' </summary>
 Public Class FileOutTests
 
-    Private Const Flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-
     ''' <summary>
     ''' Durations, then each duration's dates and rainfall, as read.
     ''' </summary>
@@ -13,23 +11,11 @@ Public Class FileOutTests
             SelectMany(Function(c) {NENS(r, c), CStr(URYOS(r, c))}).Prepend(CStr(CategoryIndex(r)))).ToArray()
     End Function
 
-    ''' <summary>
-    ''' Types a path into Mono's save dialog, a managed form whose owner is the SaveFileDialog,
-    ''' and accepts it with its Save button.
-    ''' </summary>
-    Private Shared Function SaveAs(FileName As String) As Action(Of Form)
-        Return Sub(Dialog)
-                   Dim Owner = Dialog.GetType().GetField("owner", Flags).GetValue(Dialog)
-                   DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(Owner), ComboBox).Text = FileName
-                   Dialog.AcceptButton.PerformClick()
-               End Sub
-    End Function
-
     <Fact>
     Public Sub SaveReadsBackThroughTheTopScreen()
-        ' A folder with a dot in its name, which the save must leave alone.
-        Dim Folder = IO.Path.Combine(IO.Path.GetTempPath(), "fileout.tests")
-        Dim Saved = IO.Path.Combine(Folder, "saved.rid")
+        ' A folder with a dot and capitals in its name, which the save must leave alone.
+        Dim Folder = IO.Path.Combine(IO.Path.GetTempPath(), "FileOut.Tests")
+        Dim Saved = IO.Path.Combine(Folder, "Saved.rid")
         IO.Directory.CreateDirectory(Folder)
         IO.File.Delete(Saved)
         Dim Before() As String, Caption As String = Nothing
@@ -60,8 +46,8 @@ Public Class FileOutTests
         End Using
         Assert.Equal(3 + 3 * 15 * 2, Before.Length)
         Assert.Equal(Before, InputData())
-        Assert.Equal({Folder & IO.Path.DirectorySeparatorChar, "saved.rid"}, Remembered.Select(Function(d) d.Val))
-        Assert.Equal("確率雨量・降雨強度式  saved.rid", Caption)
+        Assert.Equal({Folder & IO.Path.DirectorySeparatorChar, "Saved.rid"}, Remembered.Select(Function(d) d.Val))
+        Assert.Equal("確率雨量・降雨強度式  Saved.rid", Caption)
     End Sub
 
     ''' <summary>

@@ -10,14 +10,24 @@ Module ScreenDriver
         Dim Pending As New Queue(Of Action(Of Form))(Answers)
         Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Dim Ticker As New Timer With {.Interval = 100}
+        Dim Failure As Exception = Nothing
         AddHandler Ticker.Tick, Sub()
                                     Dim Opened = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso Not Known.Contains(f))
                                     If Opened Is Nothing OrElse Pending.Count = 0 Then Exit Sub
                                     Known.Add(Opened)
                                     ' Posted, so the tick ends and the timer goes on while the answer
                                     ' waits in a window of its own.
+                                    ' An answer that fails closes its window, so the test ends with
+                                    ' the failure instead of waiting on the window.
                                     Dim Reply = Pending.Dequeue()
-                                    Opened.BeginInvoke(Sub() Reply(Opened))
+                                    Opened.BeginInvoke(Sub()
+                                                           Try
+                                                               Reply(Opened)
+                                                           Catch ex As Exception
+                                                               Failure = ex
+                                                               Opened.Close()
+                                                           End Try
+                                                       End Sub)
                                 End Sub
         Ticker.Start()
         Try
@@ -25,6 +35,7 @@ Module ScreenDriver
         Finally
             Ticker.Dispose()
         End Try
+        If Failure IsNot Nothing Then Throw New Exception("An answer failed", Failure)
         Assert.Empty(Pending)
     End Sub
 
@@ -43,6 +54,19 @@ Module ScreenDriver
         Return Sub(Box)
                    If Seen IsNot Nothing Then Seen.Add(MessageText(Box))
                    Box.DialogResult = Result
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Types a path into Mono's save dialog, a managed form whose owner is the SaveFileDialog,
+    ''' and accepts it with its Save button.
+    ''' </summary>
+    Function SaveAs(FileName As String) As Action(Of Form)
+        Const Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Return Sub(Dialog)
+                   Dim Owner = Dialog.GetType().GetField("owner", Flags).GetValue(Dialog)
+                   DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(Owner), ComboBox).Text = FileName
+                   Dialog.AcceptButton.PerformClick()
                End Sub
     End Function
 

@@ -96,4 +96,27 @@ Public Class StartTests
         Assert.Contains("年月日 12345 は入力できません", Seen.Single())
     End Sub
 
+    <Fact>
+    Public Sub SaveKeepsTheCapitalsOfTheChosenPath()
+        Dim Folder = IO.Path.Combine(IO.Path.GetTempPath(), "Data2")
+        Dim Saved = IO.Path.Combine(Folder, "Site.rid")
+        IO.Directory.CreateDirectory(Folder)
+        IO.File.Delete(Saved)
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.TitleBox.Text = "大文字の題名"
+            ' Back asks to save data that has no file; Yes opens the save dialog.
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen) DirectCast(Screen, RitInput).Command20.PerformClick(),
+                  Answer(DialogResult.Yes),
+                  SaveAs(Saved))
+            Assert.Equal(Saved, SaveFilePath)
+            ' A missing file would stop on RitkfileOpen's message box.
+            Assert.True(IO.File.Exists(Saved), Saved)
+            Menu.CommandNew.PerformClick()
+            Menu.OpenData(Saved)
+            Assert.Equal("大文字の題名", Menu.TitleBox.Text)
+        End Using
+    End Sub
+
 End Class

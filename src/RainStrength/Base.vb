@@ -385,7 +385,6 @@ Public Class Base
 
         RVER = 1.6
 
-        FilePath = LCase(FilePath)
         Using fw43 As System.IO.StreamWriter = New System.IO.StreamWriter(FilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
             'VERSION 書き込み
             RitWriteS(0, fw43) : fw43.Close()

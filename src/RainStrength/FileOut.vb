@@ -140,7 +140,6 @@ Public Class fileout
 
 
         RVER = 1.6
-        FilePath = LCase(FilePath)
         Using sw As New StreamWriter(FilePath, False, Encoding.GetEncoding("shift_jis"))
             RitWriteS(0, sw)
             sw.Close()
