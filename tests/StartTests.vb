@@ -119,4 +119,26 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A file that is no *.rid, and one that names itself one but fails in its data, after a good
+    ''' file: the screen is as after New, and a save does not overwrite the refused file.
+    ''' </summary>
+    <Theory>
+    <InlineData("hello,world" & vbCrLf & "1,2" & vbCrLf)>
+    <InlineData("1.6,Rit" & vbCrLf & "hello,world" & vbCrLf)>
+    Public Sub RefusedFileIsNotTheFileToSaveTo(Content As String)
+        Dim Refused = IO.Path.Combine(IO.Path.GetTempPath(), "refused.rid")
+        IO.File.WriteAllText(Refused, Content)
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Drive(Sub() Menu.OpenData(Refused), Answer(DialogResult.OK))
+            Assert.Equal("", SaveFilePath)
+            Assert.Equal("", Menu.TitleBox.Text)
+            Assert.DoesNotContain("refused", Menu.Text)
+            Drive(Sub() Menu.updateAToolStripMenuItem.PerformClick(), Answer(DialogResult.No))
+        End Using
+        Assert.Equal(Content, IO.File.ReadAllText(Refused))
+    End Sub
+
 End Class

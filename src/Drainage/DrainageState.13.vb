@@ -382,6 +382,8 @@ Idolabel270:
         Exit Sub
 Label2:
         On Error GoTo 0
+        ' No name is left from an earlier file, so callers see the refusal in PGNAME.
+        PGNAME = ""
         Call MsgBox("'" & RNA & "'は､" & vbCrLf & "確率雨量・降雨強度式の計算データではありません")
     End Sub
 

@@ -37,13 +37,17 @@ Public Class RitMenu
     End Sub
 
     ''' <summary>
-    ''' Reads a *.rid file. A file that RitkfileOpen refuses leaves no file to save to.
+    ''' Reads a *.rid file. A file that RitkfileOpen refuses leaves the screen as after New.
     ''' </summary>
     Friend Sub OpenData(FileName As String)
         Dim Lines As New List(Of FileData)
         Dim LinesIdx As Integer
         RitkfileOpen(FileName, TitleBox, NameBox, Lines, LinesIdx)
-        SaveFilePath = If(PGNAME = "Rit", FileName, "")
+        If PGNAME <> "Rit" Then
+            NewData()
+            Exit Sub
+        End If
+        SaveFilePath = FileName
         RZ9 = RZ8 & "  " & RNAME
         UpdateTitle()
     End Sub
