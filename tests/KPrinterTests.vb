@@ -6,14 +6,14 @@
 Public Class KPrinterTests
 
     ''' <summary>
-    ''' Opens the test file and walks to KPrinter as a user does; Settings runs on Ritprint before
+    ''' Opens the test file Data and walks to KPrinter as a user does; Settings runs on Ritprint before
     ''' its button "PDF出力と印刷", Report on KPrinter before its back button. Every screen then
     ''' goes back to the top screen. More answers windows Report opens.
     ''' </summary>
-    Private Shared Sub WithReport(Settings As Action(Of Ritprint), Report As Action(Of KPrinter), ParamArray More As Action(Of Form)())
+    Private Shared Sub WithReport(Data As String, Settings As Action(Of Ritprint), Report As Action(Of KPrinter), ParamArray More As Action(Of Form)())
         Using Menu As New RitMenu()
             Menu.Show()
-            Menu.OpenData(CopyOfData())
+            Menu.OpenData(CopyOfData(Data))
             Dim Answers As New List(Of Action(Of Form)) From {
                 Sub(f) Back(f, DirectCast(f, RitInput).Command21, DirectCast(f, RitInput).Command20),
                 Sub(f) Back(f, DirectCast(f, Ritkotae).Command21, DirectCast(f, Ritkotae).Command20),
@@ -41,9 +41,9 @@ Public Class KPrinterTests
     <Fact>
     Public Sub SectionSwitchedOffGivesFewerPages()
         Dim AllPages, Fewer As Integer
-        WithReport(Sub(Settings) Settings.Option13_1.Checked = True, Sub(Report) AllPages = PrintPages.Count)
+        WithReport("talbot3x15.rid", Sub(Settings) Settings.Option13_1.Checked = True, Sub(Report) AllPages = PrintPages.Count)
         ' Section 2 is the raw data list.
-        WithReport(Sub(Settings) Settings.Option14_1.Checked = True, Sub(Report) Fewer = PrintPages.Count)
+        WithReport("talbot3x15.rid", Sub(Settings) Settings.Option14_1.Checked = True, Sub(Report) Fewer = PrintPages.Count)
         Assert.True(AllPages > 5, AllPages.ToString())
         Assert.True(Fewer < AllPages, Fewer & " of " & AllPages)
     End Sub
@@ -51,7 +51,7 @@ Public Class KPrinterTests
     <Fact>
     Public Sub PdfButtonReportsTheMissingWriter()
         Dim Seen As New List(Of String)
-        WithReport(Sub(Settings)
+        WithReport("talbot3x15.rid", Sub(Settings)
                    End Sub,
                    Sub(Report) Report.CommandPDF.PerformClick(),
                    Answer(DialogResult.OK, Seen))
@@ -66,7 +66,7 @@ Public Class KPrinterTests
         Dim Folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim Before = If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder), {})
         Dim Count As Integer
-        WithReport(Sub(Settings)
+        WithReport("talbot3x15.rid", Sub(Settings)
                        If Numbered Then Settings.Option5.Checked = True Else Settings.Option6.Checked = True
                        ' Numbers start on page 2 with 5.
                        IKAISHIPAGE = 2 : IPAGENO = 5
@@ -118,6 +118,28 @@ Public Class KPrinterTests
         Dim Pages = PrintedPages(False, Count)
         Assert.Equal(Count, Pages.Length)
         Assert.False(Numbered(Pages(1), "\d+"))
+    End Sub
+
+    ''' <summary>
+    ''' Draws each page on twice the paper's width, as KPrinter's preview does, and counts the
+    ''' pages with ink right of the paper's edge. Four durations are the widest table the raw
+    ''' data list takes.
+    ''' </summary>
+    <Fact>
+    Public Sub EveryPageStaysWithinThePaperWidth()
+        Dim Outside As New List(Of Integer)
+        WithReport("kimijima4x12.rid", Sub(Settings) Settings.Option9.Checked = True,
+                   Sub(Report)
+                       Dim Edge = CInt(72 * MMToInch(210))
+                       For Index = 0 To PrintPages.Count - 1
+                           Using Img As New Bitmap(2 * Edge, CInt(72 * MMToInch(297)))
+                               Img.SetResolution(72, 72)
+                               PrintPages(Index).PrintPage(Img, 1)
+                               If Enumerable.Range(Edge, Edge).Any(Function(x) Enumerable.Range(0, Img.Height).Any(Function(y) Img.GetPixel(x, y).ToArgb() <> Color.White.ToArgb())) Then Outside.Add(Index + 1)
+                           End Using
+                       Next
+                   End Sub)
+        Assert.Empty(Outside)
     End Sub
 
 End Class

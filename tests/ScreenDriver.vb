@@ -73,8 +73,8 @@ Module ScreenDriver
     ''' <summary>
     ''' A copy of the test file, so a save in place leaves the original alone.
     ''' </summary>
-    Function CopyOfData() As String
-        Dim Source = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(ScreenDriver).Assembly.CodeBase).LocalPath), "data", "talbot3x15.rid")
+    Function CopyOfData(Optional Name As String = "talbot3x15.rid") As String
+        Dim Source = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(ScreenDriver).Assembly.CodeBase).LocalPath), "data", Name)
         Dim Target = IO.Path.Combine(IO.Path.GetTempPath(), "screentests.rid")
         IO.File.Copy(Source, Target, True)
         Return Target

@@ -375,11 +375,28 @@ Module GeneralUtilities
         End Using
     End Sub
 
+    ''' <summary>
+    ''' MeasureString on a page in millimetres, alike on .NET and on Mono, whose libgdiplus ignores
+    ''' PageUnit. The text is measured as PrintData draws it, in points with the font's size in
+    ''' points as world units, and turned into millimetres. Other pages measure as they are.
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
+    Public Function MeasureOnPage(G As Graphics, Str As String, Fnt As Font) As SizeF
+        If G.PageUnit <> GraphicsUnit.Millimeter Then Return G.MeasureString(Str, Fnt)
+        Dim Size As SizeF
+        G.PageUnit = GraphicsUnit.Point
+        Using PageFont As New Font(Fnt.FontFamily, Fnt.SizeInPoints, Fnt.Style, GraphicsUnit.World)
+            Size = G.MeasureString(Str, PageFont)
+        End Using
+        G.PageUnit = GraphicsUnit.Millimeter
+        Return New SizeF(Size.Width * 25.4F / 72, Size.Height * 25.4F / 72)
+    End Function
+
     Public Function GetDisplayWidth(Ctrl As Control, GUnit As GraphicsUnit) As Double
         ' A 1×1 bitmap supplies a Graphics to measure with, so no visible control is needed.
         Dim G As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         G.PageUnit = GUnit
-        Dim Res As Double = G.MeasureString(Ctrl.Text, Ctrl.Font).Width
+        Dim Res As Double = G.MeasureOnPage(Ctrl.Text, Ctrl.Font).Width
         G.Dispose()
         Return Res
     End Function
@@ -387,14 +404,14 @@ Module GeneralUtilities
     Public Function GetDisplayWidth(Str As String, Fnt As Font, GUnit As GraphicsUnit) As Double
         Dim G As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         G.PageUnit = GUnit
-        Dim Res As Double = G.MeasureString(Str, Fnt).Width
+        Dim Res As Double = G.MeasureOnPage(Str, Fnt).Width
         G.Dispose()
         Return Res
     End Function
     Public Function GetDisplayHeight(Str As String, Fnt As Font, GUnit As GraphicsUnit) As Double
         Dim G As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         G.PageUnit = GUnit
-        Dim Res As Double = G.MeasureString(Str, Fnt).Height
+        Dim Res As Double = G.MeasureOnPage(Str, Fnt).Height
         G.Dispose()
 
         Return Res
@@ -452,13 +469,13 @@ Module GeneralUtilities
         Dim FSize As Single = CFont.Size
         Dim G As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         G.PageUnit = GraphicsUnit.Millimeter
-        Dim TextLength As Double = G.MeasureString(C, CFont).Width
+        Dim TextLength As Double = G.MeasureOnPage(C, CFont).Width
         Dim Margin As Double = MaxLength - 5
         ' Shrinks the font by 0.1 at a time until the text width in mm fits MaxLength minus a 5 mm
         ' margin. For example, MaxLength 30 gives a 25 mm target.
         Do While TextLength > Margin And FSize > 0
             FSize -= 0.1
-            TextLength = G.MeasureString(C, New Font(CFont.FontFamily, FSize, GraphicsUnit.Millimeter)).Width
+            TextLength = G.MeasureOnPage(C, New Font(CFont.FontFamily, FSize, GraphicsUnit.Millimeter)).Width
         Loop
         G.Dispose()
         Return FSize

@@ -154,7 +154,7 @@ Module PrintRenderer
             ' The font shrinks in 0.1 mm steps until the text fits w millimetres or its height
             ' reaches 0.5 mm. hsUsed keeps the final height so the raised text scales from it.
             ' With H of 0, hsWork starts at 0 and the loop does not run.
-            Do While g1.MeasureString(t, font1).Width > w And hsWork > 0.5
+            Do While g1.MeasureOnPage(t, font1).Width > w And hsWork > 0.5
                 hsWork = hsWork - 0.1
                 font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(hsWork))
                 If hsWork <= 0.5 Then
@@ -345,9 +345,9 @@ Module PrintRenderer
 
         Next Tashir
 
-        Dim fontSize = g1.MeasureString(tlstrng, font1)
+        Dim fontSize = g1.MeasureOnPage(tlstrng, font1)
         textW = fontSize.Width
-        fontSize = g1.MeasureString(tlstrng, font1)
+        fontSize = g1.MeasureOnPage(tlstrng, font1)
         textH = fontSize.Height
 
         txtX1 = X
@@ -410,8 +410,8 @@ Module PrintRenderer
                 ' LCL changes here from a character position to a millimetre offset, found by
                 ' measuring the base text in front of it. Entry 2 is pulled left by the width of
                 ' the Tanii spaces when a cut was made.
-                LCL(Tashir) = g1.MeasureString(Left(tlstrng, LCL(Tashir) - 1), font1).Width
-                If Tanii > 0 And Tashir = 2 Then LCL(Tashir) = LCL(Tashir) - g1.MeasureString(Space(Tanii), font1).Width
+                LCL(Tashir) = g1.MeasureOnPage(Left(tlstrng, LCL(Tashir) - 1), font1).Width
+                If Tanii > 0 And Tashir = 2 Then LCL(Tashir) = LCL(Tashir) - g1.MeasureOnPage(Space(Tanii), font1).Width
             Next Tashir
 
             If hsUsed > 0 Then
@@ -419,7 +419,7 @@ Module PrintRenderer
                 ' chosen above is kept.
                 font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(hsUsed * 2 / 3))
             End If
-            fontSize = g1.MeasureString(tx8(Tashir), font1)
+            fontSize = g1.MeasureOnPage(tx8(Tashir), font1)
 
             h2 = fontSize.Height
 
@@ -495,10 +495,10 @@ Module PrintRenderer
 
         End If
 
-        Dim fontSize = g1.MeasureString(t, font1)
+        Dim fontSize = g1.MeasureOnPage(t, font1)
         textW = fontSize.Width
 
-        fontSize = g1.MeasureString(t, font1)
+        fontSize = g1.MeasureOnPage(t, font1)
         textH = fontSize.Height
 
 
@@ -666,7 +666,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         Dim g As Graphics = Graphics.FromImage(canvas)
         g.PageUnit = GraphicsUnit.Millimeter
 
-        Dim nowTextHeight As Double = g.MeasureString(tlstrng, font1).Height
+        Dim nowTextHeight As Double = g.MeasureOnPage(tlstrng, font1).Height
 
 
         Dim nowpageVerticalpositon As Double = txtY1 + nowTextHeight
@@ -772,8 +772,8 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
             font1 = New Font(Pict1.Font.FontFamily, Pointfmm(H))
         End If
 
-        h0 = g1.MeasureString("=", font1).Height '''   高さh0
-        w0 = g1.MeasureString(TOSHOS, font1).Width + 1
+        h0 = g1.MeasureOnPage("=", font1).Height '''   高さh0
+        w0 = g1.MeasureOnPage(TOSHOS, font1).Width + 1
 
         w1b = 1
         w2b = 0
@@ -794,7 +794,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNBOS)
                 End If
                 w4b = Int((w4b - w1b + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), font1).Width
+                w4b = g1.MeasureOnPage(Space(w4b), font1).Width
                 w2b = w2b + w4b
                 w1b = I + 2
             End If
@@ -815,7 +815,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNBOS)
                 End If
                 w4b = Int((w4b - w1b + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), font1).Width
+                w4b = g1.MeasureOnPage(Space(w4b), font1).Width
                 w3b = w3b + w4b
                 w1b = I + 2
 
@@ -838,7 +838,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS)
                 End If
                 w4b = Int((w4b - w1b + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), font1).Width
+                w4b = g1.MeasureOnPage(Space(w4b), font1).Width
                 w5b = w5b + w4b
                 w1b = I + 2
             End If
@@ -859,7 +859,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS)
                 End If
                 w4b = Int((w4b - w1b + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), font1).Width
+                w4b = g1.MeasureOnPage(Space(w4b), font1).Width
                 w6b = w6b + w4b
                 w1b = I + 2
 
@@ -867,15 +867,15 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         Next j
 
 
-        w0_1 = g1.MeasureString(BUNBOS, font1).Width - w2b - w3b
-        w0_2 = g1.MeasureString(BUNSHIS, font1).Width - w5b - w6b
+        w0_1 = g1.MeasureOnPage(BUNBOS, font1).Width - w2b - w3b
+        w0_2 = g1.MeasureOnPage(BUNSHIS, font1).Width - w5b - w6b
         xpos0 = ZX   ''    分数の左始点X座標'
 
         ypos0 = ZY    '' 分数の左始点Y座標'
         xpos = xpos0 + w0
 
         ' The bar sits half a text height below ZY.
-        ypos = ypos0 + g1.MeasureString("A", font1).Height / 2   ''分数線のY座標'
+        ypos = ypos0 + g1.MeasureOnPage("A", font1).Height / 2   ''分数線のY座標'
 
         ' The bar is the wider part plus 2 mm, 1 mm each side. With widths 10 and 6 the bar is 12,
         ' the wider part starts 1 mm in and the narrower 3 mm in.
@@ -892,7 +892,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         ypos1 = ypos + 1
         xpos2 = xpos + (w3 - w0_2) / 2
 
-        ypos2 = ypos - 1 - g1.MeasureString(BUNSHIS, font1).Height
+        ypos2 = ypos - 1 - g1.MeasureOnPage(BUNSHIS, font1).Height
 
         PrnTani(xpos0, ypos0, 0, TOSHOS, -1, H, 0)
 
@@ -984,7 +984,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(tx0)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 ilen0 = ilen0 + w4b
                 i200 = ipos + 2
             End If
@@ -1008,7 +1008,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(tx0)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 jmaxlen = jmaxlen + w4b
                 i200 = ipos + 2
             End If
@@ -1028,7 +1028,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS2)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 min0 = min0 + w4b
                 i200 = ipos + 2
 
@@ -1049,21 +1049,21 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS2)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 mout0 = mout0 + w4b
                 i200 = ipos + 2
 
             End If
         Next xsu
-        W1 = g1.MeasureString(BUNSHIS1, NowPictureBox.Font).Width
-        W2 = g1.MeasureString(BUNSHIS2, NowPictureBox.Font).Width - min0 - mout0
-        W3 = g1.MeasureString(BUNSHIS3, NowPictureBox.Font).Width
-        W4 = g1.MeasureString(BUNSHIS4, NowPictureBox.Font).Width
-        W5 = g1.MeasureString(BUNBOS1, NowPictureBox.Font).Width
-        W6 = g1.MeasureString(BUNBOS2, NowPictureBox.Font).Width - ilen0 - jmaxlen
+        W1 = g1.MeasureOnPage(BUNSHIS1, NowPictureBox.Font).Width
+        W2 = g1.MeasureOnPage(BUNSHIS2, NowPictureBox.Font).Width - min0 - mout0
+        W3 = g1.MeasureOnPage(BUNSHIS3, NowPictureBox.Font).Width
+        W4 = g1.MeasureOnPage(BUNSHIS4, NowPictureBox.Font).Width
+        W5 = g1.MeasureOnPage(BUNBOS1, NowPictureBox.Font).Width
+        W6 = g1.MeasureOnPage(BUNBOS2, NowPictureBox.Font).Width - ilen0 - jmaxlen
 
-        w3b = g1.MeasureString(BUNBOS3, NowPictureBox.Font).Width
-        w4b = g1.MeasureString(BUNBOS4, NowPictureBox.Font).Width
+        w3b = g1.MeasureOnPage(BUNBOS3, NowPictureBox.Font).Width
+        w4b = g1.MeasureOnPage(BUNBOS4, NowPictureBox.Font).Width
 
         ' Each centre slot is the wider of its two parts plus 1 mm.
         If W1 > W2 Then
@@ -1187,9 +1187,9 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         g1 = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
         g1.PageUnit = GraphicsUnit.Millimeter
 
-        h0 = g1.MeasureString("=", NowPictureBox.Font).Height
+        h0 = g1.MeasureOnPage("=", NowPictureBox.Font).Height
 
-        w1 = g1.MeasureString(TOSHOS, NowPictureBox.Font).Width + 1
+        w1 = g1.MeasureOnPage(TOSHOS, NowPictureBox.Font).Width + 1
 
         Dim j As Integer
         Dim i200 As Integer
@@ -1210,7 +1210,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                         w4b = Len(BUNBOS)
                     End If
                     w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                    w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                    w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                     w2b = w2b + w4b
                     i200 = ipos + 2
                 End If
@@ -1228,13 +1228,13 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                         w4b = Len(BUNBOS)
                     End If
                     w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                    w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                    w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                     w3b = w3b + w4b
                     i200 = ipos + 2
 
                 End If
             Next j
-            w5 = g1.MeasureString(BUNBOS, NowPictureBox.Font).Width - w2b - w3b
+            w5 = g1.MeasureOnPage(BUNBOS, NowPictureBox.Font).Width - w2b - w3b
         End If
 
         i200 = 1
@@ -1252,7 +1252,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w2b = w2b + w4b
                 i200 = ipos + 2
             End If
@@ -1270,14 +1270,14 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w3b = w3b + w4b
                 i200 = ipos + 2
 
             End If
         Next j
 
-        w1b = g1.MeasureString(BUNSHIS, NowPictureBox.Font).Width - w2b - w3b
+        w1b = g1.MeasureOnPage(BUNSHIS, NowPictureBox.Font).Width - w2b - w3b
 
         w2 = ZX
 
@@ -1464,7 +1464,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(TOSHOS)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w1b = w1b + w4b
                 i200 = ipos + 2
 
@@ -1487,7 +1487,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(TOSHOS)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w2b = w2b + w4b
                 i200 = ipos + 2
 
@@ -1511,7 +1511,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS2)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w3b = w3b + w4b
                 i200 = ipos + 2
 
@@ -1531,7 +1531,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
                     w4b = Len(BUNSHIS2)
                 End If
                 w4b = Int((w4b - i200 + 1) / 3) + 0.5
-                w4b = g1.MeasureString(Space(w4b), NowPictureBox.Font).Width
+                w4b = g1.MeasureOnPage(Space(w4b), NowPictureBox.Font).Width
                 w5b = w5b + w4b
                 i200 = ipos + 2
 
@@ -1539,15 +1539,15 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         Next i5
 
         '''  左始点
-        w1 = g1.MeasureString(TOSHOS, NowPictureBox.Font).Width + 1 - w1b - w2b   '  左幅
-        w2 = g1.MeasureString(BUNSHIS1, NowPictureBox.Font).Width
-        w3 = g1.MeasureString(BUNSHIS2, NowPictureBox.Font).Width - w3b - w5b
+        w1 = g1.MeasureOnPage(TOSHOS, NowPictureBox.Font).Width + 1 - w1b - w2b   '  左幅
+        w2 = g1.MeasureOnPage(BUNSHIS1, NowPictureBox.Font).Width
+        w3 = g1.MeasureOnPage(BUNSHIS2, NowPictureBox.Font).Width - w3b - w5b
         ' BUNSHIS3 and BUNSHIS4 print at H / 2, so half their full-size width is used. The small
         ' bar is the wider half plus 1 mm.
-        w4 = g1.MeasureString(BUNSHIS3, NowPictureBox.Font).Width / 2
-        w5 = g1.MeasureString(BUNSHIS4, NowPictureBox.Font).Width / 2
-        w6 = g1.MeasureString(BUNSHIS5, NowPictureBox.Font).Width
-        w9 = g1.MeasureString(BUNSHIS6, NowPictureBox.Font).Width
+        w4 = g1.MeasureOnPage(BUNSHIS3, NowPictureBox.Font).Width / 2
+        w5 = g1.MeasureOnPage(BUNSHIS4, NowPictureBox.Font).Width / 2
+        w6 = g1.MeasureOnPage(BUNSHIS5, NowPictureBox.Font).Width
+        w9 = g1.MeasureOnPage(BUNSHIS6, NowPictureBox.Font).Width
 
         If w4 > w5 Then
             w8 = w4 + 1
@@ -1603,9 +1603,9 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         PrnTani(xpos0, ypos0 + RP * 0.8, 0, TOSHOS, 0, H, 0)
         PrnLine(xpos, ypos0 + RP / 5, xpos + w1, ypos0 + RP / 5, PRITPP, 0, 0)
 
-        b1 = g1.MeasureString(BUNBOS1, NowPictureBox.Font).Width
+        b1 = g1.MeasureOnPage(BUNBOS1, NowPictureBox.Font).Width
 
-        w9 = g1.MeasureString(BUNBOS2, NowPictureBox.Font).Width
+        w9 = g1.MeasureOnPage(BUNBOS2, NowPictureBox.Font).Width
 
         ' A denominator bar is drawn only for two stacked parts. It is the wider of them plus 2
         ' mm, centred under the main bar.

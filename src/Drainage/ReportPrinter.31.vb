@@ -297,10 +297,10 @@ Partial Module ReportPrinter
                 For col As Integer = 1 To KKK
                     Dim MaxNum As Double = 0
                     For t As Integer = 1 To ttn '総通路数×項目数だけ回す
-                        Dim MML As Double = Gr.MeasureString(Naiyo(1 + t, col), tEpData.Fonts(1 + t, col)).Width
+                        Dim MML As Double = Gr.MeasureOnPage(Naiyo(1 + t, col), tEpData.Fonts(1 + t, col)).Width
                         ' A leading "&" marks underlined text and is not measured.
                         If Mid(Naiyo(1 + t, col), 1, 1) = "&" Then
-                            MML = Gr.MeasureString(Mid(Naiyo(1 + t, col), 2), tEpData.Fonts(1 + t, col)).Width
+                            MML = Gr.MeasureOnPage(Mid(Naiyo(1 + t, col), 2), tEpData.Fonts(1 + t, col)).Width
                         End If
                         MaxNum = If(MaxNum < MML, MML, MaxNum)
                     Next
@@ -314,9 +314,9 @@ Partial Module ReportPrinter
                     Dim KiT As Integer = 0
                     For i = 1 To Iyoko
                         Dim NagasaS As Double = 0
-                        Dim NagasaT As Double = Gr.MeasureString(Naiyo(1, i), tEpData.Fonts(1, i)).Width
+                        Dim NagasaT As Double = Gr.MeasureOnPage(Naiyo(1, i), tEpData.Fonts(1, i)).Width
                         If Mid(Naiyo(1, i), 1, 1) = "&" Then
-                            NagasaT = Gr.MeasureString(Mid(Naiyo(1, i), 2), tEpData.Fonts(1, i)).Width
+                            NagasaT = Gr.MeasureOnPage(Mid(Naiyo(1, i), 2), tEpData.Fonts(1, i)).Width
                         End If
                         '↑基本的に上下互換のはず
                         KiL = KiT + 1
@@ -381,9 +381,9 @@ Partial Module ReportPrinter
                     For zi As Integer = 1 To sizeSS - 1 '項目数回転
                         Dim doc As String
                         If Mid(Naiyo(1, zi), 1, 1) = "&" Then
-                            doc = Gr.MeasureString(Mid(Naiyo(1, zi), 2), tEpData.Fonts(1, zi)).Width
+                            doc = Gr.MeasureOnPage(Mid(Naiyo(1, zi), 2), tEpData.Fonts(1, zi)).Width
                         Else
-                            doc = Gr.MeasureString(Naiyo(1, zi), tEpData.Fonts(1, zi)).Width
+                            doc = Gr.MeasureOnPage(Naiyo(1, zi), tEpData.Fonts(1, zi)).Width
                         End If
                         Nn1(zi - 1) = CDbl(doc)
                     Next
@@ -460,7 +460,7 @@ Partial Module ReportPrinter
                         Dim PXXX As Double = PX + PMX2
                         '単位の上下左右を求める
                         Dim SPP1 As String
-                        If Mid(ttl, 1, 1) = "&" Then SPP1 = Gr.MeasureString(Mid(ttl, 2), wwwfont).Width Else SPP1 = Gr.MeasureString(ttl, wwwfont).Width
+                        If Mid(ttl, 1, 1) = "&" Then SPP1 = Gr.MeasureOnPage(Mid(ttl, 2), wwwfont).Width Else SPP1 = Gr.MeasureOnPage(ttl, wwwfont).Width
 
                         If hh = 1 Then
                             If i = 1 Then

@@ -73,12 +73,12 @@ Partial Module ReportPrinter
             ParameterSetCount = InStr(J0, JJ3, " ") - 1
             If ParameterSetCount <= 0 Then ParameterSetCount = Len(JJ3)
             ParameterSetCount = Int((ParameterSetCount - J0 + 1) / 3) + 0.5
-            ParameterSetCount = g.MeasureString(Space(ParameterSetCount), NowPictureBox.Font).Width
+            ParameterSetCount = g.MeasureOnPage(Space(ParameterSetCount), NowPictureBox.Font).Width
         End If
-        JJA = g.MeasureString("=", NowPictureBox.Font).Width
-        BUNSHIL = g.MeasureString(FileNameKey, NowPictureBox.Font).Width
+        JJA = g.MeasureOnPage("=", NowPictureBox.Font).Width
+        BUNSHIL = g.MeasureOnPage(FileNameKey, NowPictureBox.Font).Width
         ' Adds two "=" widths of margin to the denominator width.
-        BUNBOL = g.MeasureString(JJ3, NowPictureBox.Font).Width - ParameterSetCount + JJA * 2
+        BUNBOL = g.MeasureOnPage(JJ3, NowPictureBox.Font).Width - ParameterSetCount + JJA * 2
         ' Centres the denominator in an 18-character field, counted in widths of "=". A
         ' denominator 10 "=" wide gives J0 = (18 - 10) / 2 = 4. A negative result is clamped to 0.
         J0 = (18 - (BUNBOL / JJA)) / 2
@@ -322,11 +322,11 @@ Partial Module ReportPrinter
             ParameterSetCount = InStr(J0, JJ3, " ") - 1
             If ParameterSetCount <= 0 Then ParameterSetCount = Len(JJ3)
             ParameterSetCount = Int((ParameterSetCount - J0 + 1) / 3) + 0.5
-            ParameterSetCount = g.MeasureString(Space(ParameterSetCount), NowPictureBox.Font).Width
+            ParameterSetCount = g.MeasureOnPage(Space(ParameterSetCount), NowPictureBox.Font).Width
         End If
-        JJA = g.MeasureString("=", NowPictureBox.Font).Width
-        BUNSHIL = g.MeasureString(FileNameKey, NowPictureBox.Font).Width
-        BUNBOL = g.MeasureString(JJ3, NowPictureBox.Font).Width - ParameterSetCount + JJA * 2
+        JJA = g.MeasureOnPage("=", NowPictureBox.Font).Width
+        BUNSHIL = g.MeasureOnPage(FileNameKey, NowPictureBox.Font).Width
+        BUNBOL = g.MeasureOnPage(JJ3, NowPictureBox.Font).Width - ParameterSetCount + JJA * 2
 
         ' Same centring as the first report, but in a 16-character field.
         If JJA <> 0 Then J0 = (16 - (BUNBOL / JJA)) / 2

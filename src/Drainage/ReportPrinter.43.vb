@@ -690,7 +690,7 @@ Partial Module ReportPrinter
                     ' measure the label height so the label sits above the formula row.
                     Dim gr = Graphics.FromImage(New Bitmap(1, 1))
                     gr.PageUnit = GraphicsUnit.Millimeter
-                    Call PrnText(YSTART, PageY1 + (CurrentValue - 1) * 5 - gr.MeasureString(ttl, New Font(NowPictureBox.Font.FontFamily, MojiY1, GraphicsUnit.Millimeter)).Height, 0, ttl, 0, MojiY1, 0)
+                    Call PrnText(YSTART, PageY1 + (CurrentValue - 1) * 5 - gr.MeasureOnPage(ttl, New Font(NowPictureBox.Font.FontFamily, MojiY1, GraphicsUnit.Millimeter)).Height, 0, ttl, 0, MojiY1, 0)
                     gr.Dispose()
                 End If
             Next ColumnIndex

@@ -115,7 +115,7 @@ Partial Module ReportPrinter
 		End If
 
 		' The title is centred vertically on PageY1 by half its measured height.
-		PrintRenderer.PrnText(MGX + _columnIndex, DrainageState.PageY1 - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 5, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 5, 0)
+		PrintRenderer.PrnText(MGX + _columnIndex, DrainageState.PageY1 - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 5, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 5, 0)
 
 		'２）Ｔの出力
 		DrainageState.ttl = "T(年)"
@@ -200,7 +200,7 @@ Partial Module ReportPrinter
 			DrainageState.ttl = "F(%)は､ﾍｲｽﾞﾝ分布"
 		End If
 		' The note is placed so that its bottom touches the top grid line.
-		PrintRenderer.PrnText(X1 + 1, MGY - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 3.5F, GraphicsUnit.Millimeter)).Height, 0, DrainageState.ttl, 0, 3.5, 0)
+		PrintRenderer.PrnText(X1 + 1, MGY - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 3.5F, GraphicsUnit.Millimeter)).Height, 0, DrainageState.ttl, 0, 3.5, 0)
 
 		' Phase 1 draws all five distributions. Any other phase draws only distribution
 		' CalcPhase-1.
@@ -477,7 +477,7 @@ Partial Module ReportPrinter
                                 PrintRenderer.PrnLine(DrainageState.GX1, DrainageState.GY1 + str_x, DrainageState.GX1 + 12, DrainageState.GY1 + str_x, DrainageState.PRITPP, DrainageState.ISTYLER(1), DrainageState.ICOLR(1))
                                 ' The label is centred vertically on its legend line using the
                                 ' measured 4 mm text height.
-                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(1))
+                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(1))
 
                                 str_x += str_haba
                             End If
@@ -487,7 +487,7 @@ Partial Module ReportPrinter
 
                                 DrainageState.ttl = "ｶﾞﾝﾍﾞﾙ"
                                 PrintRenderer.PrnLine(DrainageState.GX1, DrainageState.GY1 + str_x, DrainageState.GX1 + 12, DrainageState.GY1 + str_x, DrainageState.PRITPP, DrainageState.ISTYLER(2), DrainageState.ICOLR(2))
-                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(2))
+                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(2))
 
                                 str_x += str_haba
                             End If
@@ -498,7 +498,7 @@ Partial Module ReportPrinter
 
                                 DrainageState.ttl = "対数正規"
                                 PrintRenderer.PrnLine(DrainageState.GX1, DrainageState.GY1 + str_x, DrainageState.GX1 + 12, DrainageState.GY1 + str_x, DrainageState.PRITPP, DrainageState.ISTYLER(3), DrainageState.ICOLR(3))
-                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(3))
+                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(3))
 
                                 str_x += str_haba
                             End If
@@ -509,7 +509,7 @@ Partial Module ReportPrinter
 
                                 DrainageState.ttl = "岩井(片側)"
                                 PrintRenderer.PrnLine(DrainageState.GX1, DrainageState.GY1 + str_x, DrainageState.GX1 + 12, DrainageState.GY1 + str_x, DrainageState.PRITPP, DrainageState.ISTYLER(4), DrainageState.ICOLR(4))
-                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(4))
+                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(4))
 
                                 str_x += str_haba
                             End If
@@ -520,7 +520,7 @@ Partial Module ReportPrinter
 
                                 DrainageState.ttl = "岩井(両側)"
                                 PrintRenderer.PrnLine(DrainageState.GX1, DrainageState.GY1 + str_x, DrainageState.GX1 + 12, DrainageState.GY1 + str_x, DrainageState.PRITPP, DrainageState.ISTYLER(5), DrainageState.ICOLR(5))
-                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureString(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(5))
+                                PrintRenderer.PrnText(DrainageState.GX1 + 13, DrainageState.GY1 + str_x - mg.MeasureOnPage(DrainageState.ttl, New Font(PrintRenderer.NowPictureBox.Font.FontFamily, 4, GraphicsUnit.Millimeter)).Height / 2, 0, DrainageState.ttl, 0, 4, DrainageState.ICOLR(5))
 
                                 str_x += str_haba
                             End If

@@ -1,7 +1,8 @@
 Namespace RainStrength
 ''' <summary>
 ''' Holds the drawing items for one report page. Coordinates are scaled to the paper when each item
-''' is added; the brushes, pens and fonts passed in are stored as given and drawn at their own size.
+''' is added; the brushes and pens passed in are stored as given, the fonts as their size in points
+''' in world units, so that a page in points draws them at their own size.
 ''' </summary>
 Public Class PrintData
 
@@ -146,7 +147,10 @@ Public Class PrintData
         ' The scale factors in effect now are applied once, here. Items added before a factor is
         ' changed are not rescaled. The Double result is narrowed to Integer with
         ' round-half-to-even: X=5 at a factor of 0.5 gives 2.5, which is stored as 2.
-        StrDataList.Add(New StringData(ATemp, New Point(APoint.X * PaperMagnificationW, APoint.Y * PaperMagnificationH), AFont, ABrush, ARotateFlag, ARotate))
+        ' The font is kept at its size in points as world units, which both runtimes draw in the
+        ' page's units; Mono's libgdiplus draws a font in points at 96 dpi on any page.
+        StrDataList.Add(New StringData(ATemp, New Point(APoint.X * PaperMagnificationW, APoint.Y * PaperMagnificationH),
+                                       New Font(AFont.FontFamily, AFont.SizeInPoints, AFont.Style, GraphicsUnit.World), ABrush, ARotateFlag, ARotate))
     End Sub
 
     ''' <summary>
