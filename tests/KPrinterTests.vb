@@ -6,9 +6,9 @@
 Public Class KPrinterTests
 
     ''' <summary>
-    ''' Opens the test file Data and walks to KPrinter as a user does; Settings runs on Ritprint before
-    ''' its button "PDF出力と印刷", Report on KPrinter before its back button. Every screen then
-    ''' goes back to the top screen. More answers windows Report opens.
+    ''' Opens the test file Data and walks to KPrinter as a user does; Settings runs on Ritprint
+    ''' before its button "PDF出力と印刷", Report on KPrinter before its back button. Every screen
+    ''' then goes back to the top screen. More answers windows Report opens.
     ''' </summary>
     Private Shared Sub WithReport(Data As String, Settings As Action(Of Ritprint), Report As Action(Of KPrinter), ParamArray More As Action(Of Form)())
         Using Menu As New RitMenu()
@@ -122,8 +122,8 @@ Public Class KPrinterTests
 
     ''' <summary>
     ''' Draws each page on twice the paper's width, as KPrinter's preview does, and counts the
-    ''' pages with ink right of the paper's edge. Four durations are the widest table the raw
-    ''' data list takes.
+    ''' pages with ink right of the paper's edge. With four durations the raw data list is four
+    ''' pairs of date and rainfall wide.
     ''' </summary>
     <Fact>
     Public Sub EveryPageStaysWithinThePaperWidth()
