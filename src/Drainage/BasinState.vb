@@ -44,7 +44,7 @@ Module BasinState
     ''' <summary>
     ''' This pauses the calling thread for the given number of milliseconds.
     ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' BOCHO2_kfileOpenOld sets ERRS and ConvergenceEpsilon to 0.0001 on load, and BOCHO2_Zeronull
@@ -337,7 +337,7 @@ Module BasinState
                 ' below.
                 If ShapeCode(CurrentRow, ColumnIndex2) = 5 Then
                     ReDim SourceDates(MIKEDAN, CrossSectionCount, Counts(CurrentRow, ColumnIndex2))
-                    ReDim SourceTimes(CurrentRow, ColumnIndex2, Counts(CurrentRow, ColumnIndex2))
+                    ReDim SourceTimes(MIKEDAN, CrossSectionCount, Counts(CurrentRow, ColumnIndex2))
                     ReDim R(MIKEDAN, CrossSectionCount, Counts(CurrentRow, ColumnIndex2))
                     ReDim RI(MIKEDAN, CrossSectionCount, Counts(CurrentRow, ColumnIndex2))
                     ReDim RMOTO(MIKEDAN, CrossSectionCount, Counts(CurrentRow, ColumnIndex2))
@@ -831,7 +831,7 @@ Module BasinState
                 R72(CurrentRow, ColumnIndex2) = 0
                 ITAN(CurrentRow, ColumnIndex2) = 0
                 KTAN(CurrentRow, ColumnIndex2) = 0
-                TT(CurrentRow, ColumnIndex2) = 0
+                TT(CurrentRow, ColumnIndex2) = ""
                 ITKL(CurrentRow, ColumnIndex2) = 0
                 ElapsedHours(CurrentRow, ColumnIndex2) = 0
                 R72O(CurrentRow, ColumnIndex2) = 0
@@ -852,10 +852,10 @@ Module BasinState
                 Counts(CurrentRow, ColumnIndex2) = 0
                 CH(CurrentRow, ColumnIndex2) = 0
                 IKANEN(CurrentRow, ColumnIndex2) = 0
-                Dates(CurrentRow, ColumnIndex2) = 0
-                Times(CurrentRow, ColumnIndex2) = 0
-                DateEnds(CurrentRow, ColumnIndex2) = 0
-                JHME(CurrentRow, ColumnIndex2) = 0
+                Dates(CurrentRow, ColumnIndex2) = ""
+                Times(CurrentRow, ColumnIndex2) = ""
+                DateEnds(CurrentRow, ColumnIndex2) = ""
+                JHME(CurrentRow, ColumnIndex2) = ""
                 IRG(CurrentRow, ColumnIndex2) = 0
                 DUMY = 0
 
@@ -978,7 +978,7 @@ Module BasinState
             For CaseIndex = 1 To UBound(McCodeMatrix, 3)
                 CountM(CurrentRow, ColumnIndex2, CaseIndex) = 0
                 For ColumnIndex = 1 To UBound(BasinNames, 4)
-                    BasinNames(CurrentRow, ColumnIndex2, CaseIndex, ColumnIndex) = 0
+                    BasinNames(CurrentRow, ColumnIndex2, CaseIndex, ColumnIndex) = ""
                     DeltaDistance(CurrentRow, ColumnIndex2, CaseIndex, ColumnIndex) = 0
                     SLOPB2(CurrentRow, ColumnIndex2, CaseIndex, ColumnIndex) = 0
                     SODB2(CurrentRow, ColumnIndex2, CaseIndex, ColumnIndex) = 0
@@ -1330,6 +1330,7 @@ Module BasinState
                 ' HeadStages, BasinBase and SideStage are not resized in this block. They must
                 ' already cover this layer, section and 14 stages.
                 Case 2, 3
+                    CountM(CurrentRow, ColumnIndex2, I3) = MMOTO(CurrentRow, ColumnIndex2, I3)
                     For I2 = 1 To CountM(CurrentRow, ColumnIndex2, I3)
                         If Lines.Count > LinesIdx Then BNOMOTO(CurrentRow, ColumnIndex2, I3, I2) = Lines(LinesIdx).Val : LinesIdx += 1
                         If Lines.Count > LinesIdx Then DXMOTO(CurrentRow, ColumnIndex2, I3, I2) = Lines(LinesIdx).Val : LinesIdx += 1
