@@ -33,6 +33,10 @@ Partial Module DrainageState
         Dim BI1 As Long
         Dim BI2 As Long
 
+        If I123 <> 1 Then
+            CalcSteps(CurrentRow, ColumnIndex2) = RPCHMOTO(CurrentRow, ColumnIndex2)
+            CalcCounts(CurrentRow, ColumnIndex2) = Counts(CurrentRow, ColumnIndex2)
+        End If
         ' When CalcTimeStep is 0, BI1 stays 0 and the count below is left as it was, with no
         ' division.
         If CalcTimeStep <> 0 Then
