@@ -467,14 +467,14 @@ Partial Module DrainageState
                                 ' The exponent is rounded to two decimals (0.456 becomes 0.46) and
                                 ' also stored as text in FormulaTable.
                                 ExponentWeights(IndexFour, CaseIndex, RowIndex) = (Int(W5 * 100 + 0.5)) / 100
-                                BestYearText = ExponentWeights(IndexFour, CaseIndex, RowIndex)
+                                BestYearText = Format(ExponentWeights(IndexFour, CaseIndex, RowIndex), "0.##")
                                 DecimalPointPos = InStr(BestYearText, ".")
 
-                                If DecimalPointPos = 2 Then
+                                If DecimalPointPos = 1 Then
 
-                                    FormulaTable(IndexFour, CaseIndex) = "0" + Mid(BestYearText, 2, 3)
+                                    FormulaTable(IndexFour, CaseIndex) = "0" + BestYearText
                                 Else
-                                    FormulaTable(IndexFour, CaseIndex) = Mid(BestYearText, 2, 4)
+                                    FormulaTable(IndexFour, CaseIndex) = BestYearText
 
                                 End If
 
