@@ -84,6 +84,7 @@ Partial Module DrainageState
         For I = 1 To Len(Msg)
             Strs = Mid(Msg, I, 1)
             If Strs = "%" Then
+                Dim OldFont As Drawing.Font = fntTemp
                 I = I + 1
                 Select Case UCase(Mid(Msg, I, 1))
                     Case "U"
@@ -108,7 +109,11 @@ Partial Module DrainageState
                     Case "%"
                         fntTemp = New Drawing.Font(TmpFont.FontFamily, BaseFontSize)
                         G.DrawString("%", fntTemp, Brushes.Black, DrawPoint)
+                        DrawPoint = New Point(CInt(DrawPoint.X + fntTemp.Size * Tuning), DrawPoint.Y)
                 End Select
+                If OldFont IsNot fntTemp AndAlso OldFont IsNot TmpFont Then
+                    OldFont.Dispose()
+                End If
             Else
                 G.DrawString(Strs, fntTemp, Brushes.Black, DrawPoint)
                 ' Every character advances by the same amount, font size times Tuning, whatever
@@ -117,6 +122,9 @@ Partial Module DrainageState
                 DrawPoint = New Point(CInt(DrawPoint.X + fntTemp.Size * Tuning), DrawPoint.Y)
                 ' The current font becomes the base for later style codes only after a character
                 ' is drawn with it.
+                If TmpFont IsNot fntTemp Then
+                    TmpFont.Dispose()
+                End If
                 TmpFont = fntTemp
             End If
         Next
