@@ -105,6 +105,7 @@ Partial Module DrainageState
                                 Next ILp
                             Next I
                     End Select
+                    IL = 0
                     For J = 1 To HvCountSaved(CurrentRow, ColumnIndex2)
                         If FlowHorizontal(CurrentRow, ColumnIndex2, J) = FlowHorizontalSaved(CurrentRow, ColumnIndex2, J) And FlowFront(CurrentRow, ColumnIndex2, J) = FlowFrontSaved(CurrentRow, ColumnIndex2, J) And FlowVertical(CurrentRow, ColumnIndex2, J) = FlowVerticalSaved(CurrentRow, ColumnIndex2, J) Then
                             IL = IL + 1
