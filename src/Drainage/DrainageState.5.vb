@@ -970,11 +970,9 @@ Namespace Drainage
                             If colNo > ID11(countNo, rowNo) Then
                                 PCGHYDR(countNo, rowNo, colNo) = 0
                             Else
-                                If (EOF(1) = False) Then
-                                    If (params.Count > r) Then
-                                        PCGHYDR(countNo, rowNo, colNo) = params(r).Val
-                                        r = r + 1
-                                    End If
+                                If (params.Count > r) Then
+                                    PCGHYDR(countNo, rowNo, colNo) = params(r).Val
+                                    r = r + 1
                                 End If
                             End If
                             PCG(countNo, rowNo, colNo) = PCGHYDR(countNo, rowNo, colNo)
@@ -994,6 +992,8 @@ Namespace Drainage
 ' save switched to Resume Next. The method ends here.
 ERROR_Renamed:
             On Error GoTo 0
+            CurrentRow = IDCNT_BK
+            ColumnIndex2 = IMCNT_BK
 
             MsgBox("'" & KNA & "'は､" & vbCr & vbLf & "厳密解法による洪水調節計算データではありません")
 
