@@ -763,31 +763,31 @@ Namespace Drainage
                                     Else
                                         IDMY1 = Mid(FormattedTime, 1, ColumnIndex - 1)
                                         If IDMY1 < 10 Then
-                                            ANSS = "0" & String.Format("{0:0}", Str(IDMY1))
+                                            ANSS = "0" & String.Format("{0:0}", IDMY1)
                                         Else
-                                            ANSS = String.Format("{0:#0}", Str(IDMY1))
+                                            ANSS = String.Format("{0:#0}", IDMY1)
                                         End If
                                         If RowIndex = 0 Then
                                             IDMY2 = Mid(FormattedTime, ColumnIndex + 1, 3)
                                             If IDMY2 < 10 Then
-                                                ANSS = ANSS & ":0" & String.Format("{0:0}", Str(IDMY2))
+                                                ANSS = ANSS & ":0" & String.Format("{0:0}", IDMY2)
                                             Else
-                                                ANSS = ANSS & ":" & String.Format("{0:#0}", Str(IDMY2))
+                                                ANSS = ANSS & ":" & String.Format("{0:#0}", IDMY2)
                                             End If
                                             FormattedTime = Mid(ANSS, 1, 5)
                                             If CalcTimeStep < 1 Then FormattedTime = FormattedTime + ":00"
                                         Else
                                             IDMY2 = Mid(FormattedTime, ColumnIndex + 1, RowIndex - ColumnIndex - 1)
                                             If IDMY2 < 10 Then
-                                                ANSS = ANSS & ":0" & String.Format("{0:0}", Str(IDMY2))
+                                                ANSS = ANSS & ":0" & String.Format("{0:0}", IDMY2)
                                             Else
-                                                ANSS = ANSS & ":" & String.Format("{0:#0}", Str(IDMY2))
+                                                ANSS = ANSS & ":" & String.Format("{0:#0}", IDMY2)
                                             End If
                                             IDMY3 = Mid(FormattedTime, RowIndex + 1, 3)
                                             If IDMY3 < 10 Then
-                                                ANSS = ANSS & ":0" & String.Format("{0:0}", Str(IDMY3))
+                                                ANSS = ANSS & ":0" & String.Format("{0:0}", IDMY3)
                                             Else
-                                                ANSS = ANSS & ":" & String.Format("{0:#0}", Str(IDMY3))
+                                                ANSS = ANSS & ":" & String.Format("{0:#0}", IDMY3)
                                             End If
                                             FormattedTime = Mid(ANSS, 1, 8)
                                         End If
@@ -2676,7 +2676,7 @@ Namespace Drainage
                     End If
 
                     If FormatVersion(CurrentRow, ColumnIndex2) >= 3.53 Then
-                        If IMIEKENR = 0 And PATTERNNO > 0 And PATTERNBAI > 0 And PATTERNERIA <> "" Then
+                        If IMIEKENR <> 1 And PATTERNNO > 0 And PATTERNBAI > 0 And PATTERNERIA <> "" Then
                             On Error GoTo 0
                             MsgBox("三重県の降雨パターン使用のデータですが、[三重県の降雨パターン使用]になっていません" & vbCrLf &
                                    "[メニュー][基準等の設定][特殊基準][降雨強度式の選択]" & vbCrLf &
