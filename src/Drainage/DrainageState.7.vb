@@ -6,7 +6,7 @@ Partial Module DrainageState
     ''' The parameters shadow the module arrays of the same names.
     ''' </summary>
     Public Sub SetKasenSuiiData(
-                KASENSUII_INPPT(,) As Single, KASENSUII_INPNO(,) As Single, KASENSUII_INPUT(,,) As Double, KASENSUIINO(,) As Single, KASENSUII(,,) As Double)
+                KASENSUII_INPPT(,) As Single, KASENSUII_INPNO(,) As Single, KASENSUII_INPUT(,,) As Double, KASENSUIINO(,) As Single, ByRef KASENSUII(,,) As Double)
 
         Dim IDT As Long
         Dim TOT As Single
@@ -29,7 +29,7 @@ Partial Module DrainageState
         ' The third bound is the largest of the step count, the existing bound and the
         ' DataCountTable entry, so it never drops below the existing bound. The UBound call above
         ' requires KASENSUII to be allocated already.
-        ReDim KASENSUII(MIKEDAN, CrossSectionCount, MarginOne)
+        ReDim Preserve KASENSUII(UBound(KASENSUII, 1), UBound(KASENSUII, 2), MarginOne)
 
         ' Step IDT is sampled at time CalcTimeStep*(IDT-1), so step 1 is time 0 and index 0 is not
         ' filled here.
