@@ -72,6 +72,7 @@ Partial Module DrainageState
                     ' In the branch below version 1.01 the first stored value is HKAKUR itself,
                     ' not a version. A first value of 1 gives HKANEN 100 and ratio 1.2, and any
                     ' other value gives 200 and 1.0. The next value read is then HTOTATU.
+                    KouzibakiControl = 1
                     HKAKUR = HVER
                     If HKAKUR = 1 Then
                         HKANEN = 100
