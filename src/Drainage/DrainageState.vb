@@ -31,7 +31,7 @@ Partial Module DrainageState
     ''' Blocks the calling thread for the given number of milliseconds. Called from a form's thread,
     ''' the window neither repaints nor takes input until it returns.
     ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
     ''' <summary>
     ''' Under Option Strict Off, a Double assigned to an Integer field converts silently with
     ''' banker's rounding: 2.5 becomes 2 and 3.5 becomes 4. A value outside the Integer range throws
