@@ -84,9 +84,9 @@ Partial Module ReportPrinter
             Mojisize = 4
             Itate = 2
             ' TATEP lists the row count of each band and Itate how many bands are used: two header
-            ' rows and SIKESU facility rows here.
+            ' rows, then SIKESU facility rows and the total row here.
             TATEP(1) = 2
-            TATEP(2) = SIKESU
+            TATEP(2) = SIKESU + 1
 
             Call DrawTable(PageX1 + 4, 0, 0, Mojisize, 0, 0, False, Nothing)
             CurrentValue = CurrentValue + TATEP(1) + TATEP(2)
@@ -218,7 +218,7 @@ Partial Module ReportPrinter
                 Naiyo(4, 2) = "  (m3/hr)    (m3/hr)     (m3/hr)    (m3/hr)"
 
                 For I = 1 To SIKESU
-                    Naiyo(1 + I + 3, 4) = format2(ResistanceCoefficients1(I), "#####0.000 ") & format2(ResistanceCoefficients2(I), "#####0.000 ") & format2(ResistanceCoefficients3(I), "#####0.000 ") & format2(ResistanceCoefficients4(I), "#####0.000")
+                    Naiyo(1 + I + 3, 2) = format2(ResistanceCoefficients1(I), "#####0.000 ") & format2(ResistanceCoefficients2(I), "#####0.000 ") & format2(ResistanceCoefficients3(I), "#####0.000 ") & format2(ResistanceCoefficients4(I), "#####0.000")
                 Next I
 
                 Naiyo(1 + SIKESU + 4, 1) = "計"
@@ -1023,7 +1023,7 @@ Partial Module ReportPrinter
                 End If
 
                 If SITAN = 2 Then
-                    BestYearText = "60"
+                    BestYearText = "1"
                 Else
                     BestYearText = "1"
                 End If
@@ -1250,7 +1250,7 @@ Partial Module ReportPrinter
         ' With X = ti^^n/m, setting the derivative to zero and clearing the denominator gives the
         ' quadratic SA1·X**2 + SA2·X + SA3 = 0. SA1 to SA3, the roots in LogSamples, the flags SX1
         ' and SX2 and the chosen index SIMAX are all read as already computed.
-        Select Case ExtraCountA
+        Select Case If(KanShizuokaCount = 1 And ExtraCountA = 1, 0, ExtraCountA)
             Case 0
                 ttl = Space(2) & "となり、ti^^" & RNM & " = X とおいて上式を整理すると"
                 Call PrnTani(PageX1, (PageY1 + CurrentValue * 5), 0, ttl, 0, 4, 0)
@@ -1499,7 +1499,7 @@ Partial Module ReportPrinter
                 End Select
                 CurrentValue = CurrentValue + 2
                 ' The result is VelocityValues(SIMAX), the entry for the adopted root.
-                ttl = Space(4) + "= " & format2(VelocityValues(SIMAX), "##,###,##0." & format2(3, "0")) & " (m3)"
+                ttl = Space(4) + "= " & format2(VelocityValues(SIMAX), "##,###,##0.000") & " (m3)"
 
                 Call PrnTani(PageX1, (PageY1 + CurrentValue * 5), 0, ttl, 0, 4, 0)
 
@@ -1513,15 +1513,15 @@ Partial Module ReportPrinter
                 End If
 
             ' For ExtraCountA 1 the result sentence prints only under KanShizuokaCount 0; under
-            ' KanShizuokaCount 1 nothing is printed here.
+            ' KanShizuokaCount 1 the Case 0 solution is printed instead.
             Case 1
                 '流下能力による検討の中の微分
                 If KanShizuokaCount = 0 Then
-                    ttl = Space(2) + "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0 ") & Trim(SST) & "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0." & format2(3, "0")) & " (m3)である。"
+                    ttl = Space(2) + "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0 ") & Trim(SST) & "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0.000") & " (m3)である。"
                     Call PrnTani(PageX1, (PageY1 + CurrentValue * 5), 0, ttl, 0, 4, 0)
                 End If
             Case 2
-                ttl = Space(2) + "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0 ") & Trim(SST) & "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0." & format2(3, "0")) & " (m3)である。"
+                ttl = Space(2) + "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0 ") & Trim(SST) & "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0.000") & " (m3)である。"
                 Call PrnTani(PageX1, (PageY1 + CurrentValue * 5), 0, ttl, 0, 4, 0)
         End Select
 
