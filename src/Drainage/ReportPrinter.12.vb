@@ -429,9 +429,9 @@ Partial Module ReportPrinter
         ' TLS is K = L/√S. For example, L = 1500 and S = 0.008 give about 16771, which is inside
         ' the range.
         DrainageState.ttl = " = " + PrintRenderer.format2(DrainageState.TLS, "#####0")
-        ' Both ends are compared strictly, so K equal to exactly 4000 or 400000 is reported as
-        ' outside the range.
-        If DrainageState.TLS > 4000 And DrainageState.TLS < 400000 Then
+        ' Both ends are compared inclusively, so K equal to exactly 4000 or 400000 is reported as
+        ' inside the range.
+        If DrainageState.TLS >= 4000 And DrainageState.TLS <= 400000 Then
             DrainageState.ttl = DrainageState.ttl + Space(2) + "(4000≦K=" + PrintRenderer.format2(DrainageState.TLS, "#####0") + "≦400000 土研式の範囲内)"
         Else
             DrainageState.ttl = DrainageState.ttl + Space(2) + "K=" & PrintRenderer.format2(DrainageState.TLS, "#####0 ") + "(4000～400000)   土研式の範囲外"
