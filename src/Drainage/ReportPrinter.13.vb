@@ -429,8 +429,8 @@ Partial Module ReportPrinter
             DrainageState.FileNameKey = Mid(DrainageState.ParameterItems(C), DrainageState.RowIndex + 1, 10)
             ' The label is centred in a width of 10, and the smaller half of the shortfall goes on
             ' the left. For example, a width of 5 gives 2 spaces left and 3 right. If LenMbcs
-            ' reports more than 10, the counts go negative and Space raises ArgumentException.
-            _columnIndex = 10 - PrintRenderer.LenMbcs(DrainageState.FileNameKey)
+            ' reports more than 10, no padding is added.
+            _columnIndex = Math.Max(0, 10 - PrintRenderer.LenMbcs(DrainageState.FileNameKey))
             _columnIndex2 = _columnIndex \ 2
             _pageRow = _columnIndex - _columnIndex2
             DrainageState.Naiyo(2, C + 1) = Space(_columnIndex2) & Mid(DrainageState.ParameterItems(C), DrainageState.RowIndex + 1, 10) & Space(_pageRow)
@@ -491,7 +491,7 @@ Partial Module ReportPrinter
                 _columnIndex2 = 0
                 _pageRow = 0
                 DrainageState.FileNameKey = Mid(DrainageState.ParameterItems(C), DrainageState.RowIndex + 1, 10)
-                _columnIndex = 10 - PrintRenderer.LenMbcs(DrainageState.FileNameKey)
+                _columnIndex = Math.Max(0, 10 - PrintRenderer.LenMbcs(DrainageState.FileNameKey))
                 _columnIndex2 = _columnIndex \ 2
                 _pageRow = _columnIndex - _columnIndex2
                 DrainageState.Naiyo(2, C + 1) = Space(_columnIndex2) & Mid(DrainageState.ParameterItems(C), DrainageState.RowIndex + 1, 10) & Space(_pageRow)
