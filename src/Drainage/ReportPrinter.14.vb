@@ -26,10 +26,10 @@ Partial Module ReportPrinter
         Else
             ncus = 50
         End If
-        If CurrentRow <> MIKEDAN Then
+        If MIKEDAN > 1 Then
             ttl = CStr(CurrentRow) & "段目"
-            If CurrentRow = MIKEDAN Then ttl = ttl & BANGOS(ColumnIndex2) & "(最終池)"
             ttl = ttl & BANGOS(ColumnIndex2)
+            If CurrentRow = MIKEDAN Then ttl = ttl & "(最終池)"
             If MIKEBANGO2(CurrentRow, ColumnIndex2) = 5 Then ttl = ttl & "(流入池)"
             PrnText((PageX1 + ncus / 2&), PageY1, 0, ttl, 0, 7, 0)
         End If
