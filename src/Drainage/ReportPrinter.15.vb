@@ -363,6 +363,7 @@ Namespace Drainage
                             Next
                         Next
                     End If
+                    CurrentRow = savedRow : ColumnIndex2 = savedCol
                 End If
 
                 ' If neither condition holds, Ikosu keeps the value from the previous block.
@@ -371,10 +372,9 @@ Namespace Drainage
                 ElseIf IR(CurrentRow, ColumnIndex2) = 2 And IRT(CurrentRow, ColumnIndex2) <> 9999 And IRG(CurrentRow, ColumnIndex2) = 2 Then
                     Ikosu = 23
                 End If
-                If CurrentValue + Ikosu > Igyosu Then PRPAGE(1)
+                PRPAGE(1)
 
-                ' PrintNewPage runs regardless of the test above, so the rainfall section always
-                ' starts on a new page. The test only decides whether PRPAGE(1) is called first.
+                ' The page is counted and the rainfall section always starts on a new page.
                 PrintNewPage()
                 CurrentValue = -1
 
@@ -662,11 +662,13 @@ Namespace Drainage
             If MIKEDAN > 1 And CurrentRow = MIKEDAN And IORIF(CurrentRow, ColumnIndex2) = 0 Then ss = 10
             If ITOSHI(CurrentRow, ColumnIndex2) = 2 Then
                 masuCount = 0
-                For K = 1 To IORSUMASU(CurrentRow, ColumnIndex2, 1) + 1
-                    If ICASEA1 = 1 Or (ICASEA1 = 2 And N = PatternFactor(CurrentRow, ColumnIndex2)) Then
-                        If IORDMNMASU(CurrentRow, ColumnIndex2, K, N) = 2 Then masuCount = masuCount + 1
-                    End If
-                Next K
+                For N = 1 To IORIFMASU(CurrentRow, ColumnIndex2)
+                    For K = 1 To IORSUMASU(CurrentRow, ColumnIndex2, 1) + 1
+                        If ICASEA1 = 1 Or (ICASEA1 = 2 And N = PatternFactor(CurrentRow, ColumnIndex2)) Then
+                            If IORDMNMASU(CurrentRow, ColumnIndex2, K, N) = 2 Then masuCount = masuCount + 1
+                        End If
+                    Next K
+                Next N
             End If
 
             If ICASEA1 = 1 Then
