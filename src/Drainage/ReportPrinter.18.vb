@@ -25,7 +25,7 @@ Partial Module ReportPrinter
             If MIKEDAN > 1 And IDCNTD < MIKEDAN Then
             Else
                 ttl = Format$(CStr(CurrentRow), "#0") & "段目" & BANGOS(ColumnIndex2)
-                If MIKEDAN > 1 And RowIndex = MIKEDAN Then
+                If MIKEDAN > 1 And CurrentRow = MIKEDAN Then
                     ttl = ttl & "(最終池)"
                 Else
                     ttl = ttl & " 　　　 "
