@@ -262,7 +262,7 @@ Partial Module ReportPrinter
         If POUTY = 1 Then
             QCLIM = IPCMAX
         Else
-            QCLIM = MAXDMY
+            QCLIM = IPCMAX
         End If
         ' Nothing about Qc is drawn when QC is above QCLIM.
         If QC(CurrentRow, ColumnIndex2) <= QCLIM Then
@@ -346,7 +346,7 @@ Partial Module ReportPrinter
                     PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20, 0, ttl, 0, 3, ICOL(5))
                 ElseIf IORIF(CurrentRow, ColumnIndex2) = 0 Then
                     ttl = "Qosin=" & format2(PCSIN(CurrentRow, ColumnIndex2, IPCOMAX(CurrentRow, ColumnIndex2)), SEIDOS) & "(" + "m3/s" + ")"
-                    PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20 + (NC - 1) * 3, 0, ttl, 0, 3, ICOL(5))
+                    PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20, 0, ttl, 0, 3, ICOL(5))
                 End If
 
                 For NC = 1 To IOUTFLAG
