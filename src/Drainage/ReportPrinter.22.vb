@@ -103,7 +103,7 @@ Partial Module ReportPrinter
             Naiyo(4, 5) = "-(n-1)･rn-1"
             Naiyo(5, 5) = "(mm/hr)"
             If IUSUISINTO <> 2 Or (QphTable(CurrentRow, ColumnIndex2) <> 9 Or SINTOMODEL(CurrentRow, ColumnIndex2) <> 1) Then
-                Naiyo(5, 6) = "(mm/hr)"
+                Naiyo(5, 6) = "(mm)"
             End If
             Naiyo(5, 2) = "(分)"
             Naiyo(5, 3) = "(mm/hr)"
@@ -436,7 +436,7 @@ Partial Module ReportPrinter
                 If IRYUSAPORO = 1 Then
                     ' R = In·(t/60), matching the "R=In･(Δt/60)" heading. When IRYUSAPORO is 1,
                     ' column 6 prints this value instead of Q.
-                    RIDMY = Int(RDY3 * ArrivalTimes(CurrentRow, ColumnIndex2) / 60 * SEIDOD + 0.5) / SEIDOD
+                    RIDMY = Int(RDY3 * RPCHKSN(CurrentRow, ColumnIndex2) / 60 * SEIDOD + 0.5) / SEIDOD
                 End If
                 Select Case IRYUSAPORO
                     Case 0, 2
