@@ -62,7 +62,7 @@ Partial Module ReportPrinter
         ' CalcTimeStep = 10 give 13 rows, 0 to 120 minutes.
         For ColumnIndex = 1 To (ID5DMY + PlotCount)
             '
-            If ((ColumnIndex >= (_peakIndex - 10) And ColumnIndex <= (_peakIndex + 10)) Or ((ColumnIndex - 1) Mod TPCHDV = 0)) Or (ID5DMY + PlotCount) Then
+            If ((ColumnIndex >= (_peakIndex - 10) And ColumnIndex <= (_peakIndex + 10)) Or ((ColumnIndex - 1) Mod TPCHDV = 0)) Or ColumnIndex = (ID5DMY + PlotCount) Then
                 '
                 T1 = (ColumnIndex - 1) * CalcTimeStep                   ' 実績時刻                                 'タイムピッチ（TPCH）分後の計算
                 '
@@ -106,7 +106,7 @@ Partial Module ReportPrinter
                 ' rows get values and the 5 and 15 minute rows leave both cells blank.
                 If T1 = 0 Or ((CalcTimeStep >= 1) And (T1 / RPCHDDD <> Fix(T1 / RPCHDDD))) Or ((CalcTimeStep < 1) And SingleMod(T1, RPCHDDD) = 1) Then
                     _columnIndex = _columnIndex + 1 '雨量は無し
-                    _columnIndex = _columnIndex + 1 '降雨強度は無し
+                    If IRYUSAPORO = 0 Then _columnIndex = _columnIndex + 1 '降雨強度は無し
                 Else
                     '雨量および降雨強度を出力
                     J = J + 1
@@ -394,7 +394,7 @@ Partial Module ReportPrinter
                 Naiyo(5, 2) = "(" & TimeTableNames(CurrentRow, ColumnIndex2) & ")"
                 Naiyo(5, 3) = "(mm/hr)"
                 Naiyo(5, 5) = "(mm/hr)"
-                Naiyo(5, 6) = "(mm/hr)"
+                Naiyo(5, 6) = "(mm)"
             Case 2
 
         End Select
@@ -455,7 +455,7 @@ Partial Module ReportPrinter
             CaseIndex = 1
         End If
         ' Room for HqCsuTable \ CaseIndex + 1 stepped rows plus one appended row. With 23 rows and
-        ' CaseIndex 5 the rows are 1, 6, 11, 16, 21, then 23 is appended because 23 is not a
+        ' CaseIndex 5 the rows are 1, 6, 11, 16, 21, then 23 is appended because 22 is not a
         ' multiple of 5.
         ReDim IDVMY((HqCsuTable(CurrentRow, ColumnIndex2) \ CaseIndex + 1) + 1)
         IndexFour = 0
@@ -463,7 +463,7 @@ Partial Module ReportPrinter
             IndexFour = IndexFour + 1
             IDVMY(IndexFour) = RowIndex
         Next RowIndex
-        If (HqCsuTable(CurrentRow, ColumnIndex2) \ CaseIndex) * CaseIndex <> HqCsuTable(CurrentRow, ColumnIndex2) Then 'ピッチが大きい時にエラーでる
+        If ((HqCsuTable(CurrentRow, ColumnIndex2) - 1) \ CaseIndex) * CaseIndex <> HqCsuTable(CurrentRow, ColumnIndex2) - 1 Then 'ピッチが大きい時にエラーでる
             IndexFour = IndexFour + 1
             IDVMY(IndexFour) = HqCsuTable(CurrentRow, ColumnIndex2)
         End If
@@ -488,7 +488,7 @@ Partial Module ReportPrinter
         End If
         ' The note with the full computed level range and pitch is printed only when the last
         ' level was appended.
-        If (HqCsuTable(CurrentRow, ColumnIndex2) \ CaseIndex) * CaseIndex <> HqCsuTable(CurrentRow, ColumnIndex2) Then
+        If ((HqCsuTable(CurrentRow, ColumnIndex2) - 1) \ CaseIndex) * CaseIndex <> HqCsuTable(CurrentRow, ColumnIndex2) - 1 Then
             CurrentValue = CurrentValue + 1
             PrintWrappedTitle(Space(3) & "実際の計算は、" & format2(PmhValues(ICT, 1), "###0.000") & "m～" & format2(PmhValues(ICT, HqCsuTable(CurrentRow, ColumnIndex2)), "###0.000") & "m" & _
        "までを" & format2(QuarterPitch(CurrentRow, ColumnIndex2), "0.00") + "mピッチごとに計算した放流量・貯留量を使用した。", 3)
