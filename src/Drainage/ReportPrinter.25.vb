@@ -49,7 +49,7 @@ Partial Module ReportPrinter
             Else
                 ttl = "Case No." & format2(ICT, "0") & " / Case No." & format2(IORIF(CurrentRow, ColumnIndex2), "0")
             End If
-            ttl = ttl & "(出力打切継続時刻" & format2(IDSTPINJ, "#0,000") & "分／池空迄" & format2(IDSTPHYJ, "##,##0") & "分)"
+            ttl = ttl & "(出力打切継続時刻" & format2(IDSTPINJ, "##,##0") & "分／池空迄" & format2(IDSTPHYJ, "##,##0") & "分)"
 
             PrnText(PageX1 + 10, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
             CurrentValue = CurrentValue + 2
@@ -322,9 +322,9 @@ TTLD0:
         Next
         ' owari is the tail of SEIDOS as long as the widest value. For example, "####0.000" with a
         ' widest value of 6 characters gives "#0.000". owari is assigned only when that value is
-        ' shorter than SEIDOS.
+        ' not longer than SEIDOS.
         ykesu = Len(SEIDOS) - mkesu
-        If (ykesu > 0) Then owari = Mid(SEIDOS, ykesu + 1, 10)
+        If (ykesu >= 0) Then owari = Mid(SEIDOS, ykesu + 1, 10)
 
         ' Each pattern is 11 characters wide, so the water-level column keeps one width. Any other
         ' SuiiKeta leaves mSeido unassigned.
@@ -387,9 +387,9 @@ TTLD0:
                     Naiyo(1 + IPTR + 2, 1) = BestYearText & format2(_rowNumber, "####0")
                     If IMIEKENR = 1 Then
                         If IRATIO > 0 Then
-                            ' This equals IRATIO * (I - 1). With IRATIO 2, step 3 reads record 4,
-                            ' and step 1 gives 0, which leaves the cell empty.
-                            IMIEKENR2 = IRATIO * I - IRATIO
+                            ' This equals IRATIO * (I - 1) + 1. With IRATIO 2, step 3 reads record 5,
+                            ' and step 1 reads record 1.
+                            IMIEKENR2 = IRATIO * I - IRATIO + 1
                         Else
                             IMIEKENR2 = I
                         End If
