@@ -29,7 +29,7 @@ Partial Module ReportPrinter
         Else
             ttl = "Case No." & format2(ICT, "0") & " / Case No." & format2(IORIF(CurrentRow, ColumnIndex2), "0")
         End If
-        ttl = ttl & "(出力打切継続時刻" & format2(IDSTPINJ, "#0,000") & "分／池空迄" & format2(IDSTPHYJ, "##,##0") & "分)"
+        ttl = ttl & "(出力打切継続時刻" & format2(IDSTPINJ, "##,##0") & "分／池空迄" & format2(IDSTPHYJ, "##,##0") & "分)"
         PrnText(PageX1 + 10, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
         SISETSUHED(Pict, 1)
         SISETSUHED(Pict, 2)
@@ -203,9 +203,9 @@ Partial Module ReportPrinter
                     Naiyo(1 + IPTR + 3, 1) = JJ4 & format2(_rowNumber, "####0")
                     If IMIEKENR = 1 Then
                         If IOLMJ > 0 Then
-                            ' En = IOLMJ × (ip − 1). Step 1 gives 0 and leaves the date cell
-                            ' unwritten. For example, with IOLMJ = 3, step 4 gives 9.
-                            En = IOLMJ * ip - IOLMJ
+                            ' En = IOLMJ × (ip − 1) + 1. Step 1 gives record 1. For example,
+                            ' with IOLMJ = 3, step 4 gives 10.
+                            En = IOLMJ * ip - IOLMJ + 1
                         Else
                             En = ip
                         End If
