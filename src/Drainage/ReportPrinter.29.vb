@@ -75,7 +75,7 @@ Partial Module ReportPrinter
                                 max_POX1(ColumnIndex) = PoXValues(ColumnIndex, II, 1)
                             End If
                         End If
-                    Case 1 To IORSU(CurrentRow, ColumnIndex2) + 2
+                    Case 1 To IORSUMASU(CurrentRow, ColumnIndex2, 1) + 2
                         If max_POX1(ColumnIndex) < PoXValues(ColumnIndex, II, 1) Then
                             max_POX1(ColumnIndex) = PoXValues(ColumnIndex, II, 1)
                         End If
@@ -165,6 +165,9 @@ Partial Module ReportPrinter
 
                     If _pageRow = 1 Then
                         IyokoS = Int(Iinelong / (Xfx2 - Xfx1 + 10) + 0.1)
+                        If IyokoS <= 0 Then
+                            IyokoS = 1
+                        End If
                     End If
                     If IyokoS > 1 Then
                         CurrentValue = CurrentValue - 1 : IyokoS = 1
