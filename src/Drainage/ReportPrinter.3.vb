@@ -470,12 +470,11 @@ Partial Module ReportPrinter
         End If
         IJNP = 0
 
-        ' The Qc line is only drawn if it fits the flow axis; the side-weir layout tests against
-        ' the full axis top IPCMAX.
+        ' The Qc line is only drawn if it fits under the flow axis top IPCMAX.
         If KAKKO = 1 Then
             X2 = IPCMAX
         Else
-            X2 = MAXDMY
+            X2 = IPCMAX
         End If
 
         If QC(CurrentRow, ColumnIndex2) <= X2 Then
@@ -626,7 +625,7 @@ Partial Module ReportPrinter
                     Call PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20, 0, ttl, 0, 3, ICOL(5))
                 ElseIf KAKKO = 2 And IORIF(CurrentRow, ColumnIndex2) = 0 Then
                     ttl = "Qosin=" & format2(PCSIN(CurrentRow, ColumnIndex2, IPCOMAX(CurrentRow, ColumnIndex2)), SEIDOS) & "(m3/s)"
-                    Call PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20 + (ICASE - 1) * 3, 0, ttl, 0, 3, ICOL(5))
+                    Call PrnTani(PzX1Values(3) + 34, PzY1Values(3) + 20, 0, ttl, 0, 3, ICOL(5))
                 End If
                 For ICASE = 1 To IQQ
                     If ICASEA1 = 1 Or (ICASEA1 = 2 And ICASE = PatternFactor(CurrentRow, ColumnIndex2)) Then
