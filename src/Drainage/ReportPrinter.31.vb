@@ -35,7 +35,7 @@ Partial Module ReportPrinter
         Next
         ' Every branch keeps XScale * XStep = 400, so one 400-unit tick is one XStep; for example,
         ' a widest overflow of 10 m gives a scale of 200 per metre and ticks of 2 m. Select Case
-        ' takes the first match, so 6 lands in "0 To 6"; negative widths and widths over 48 fall
+        ' takes the first match, so 6 lands in "0 To 6"; negative widths and widths over 96 fall
         ' to Case Else.
         Select Case HHABA(last)
             Case 0 To 6
@@ -50,7 +50,7 @@ Partial Module ReportPrinter
             Case 24 To 48
                 XScale = 200 / 2.5
                 XStep = 5
-            Case 24 To 48
+            Case 48 To 96
                 XScale = 200 / 5
                 XStep = 10
             Case Else
@@ -161,21 +161,18 @@ Partial Module ReportPrinter
 
     Public Sub DrawTable(ByVal ZX As Single, ByVal ZY As Single, ByVal Iten As Integer, ByVal MojisizeA As Single, ByVal Masulong As Single, ByVal MojiGyopich As Integer, Optional ByVal CustomNaiyoFlag As Boolean = False, Optional ByVal CustomNaiyo As NaiyoData = Nothing)
         Dim PX As Single, PMX2 As Single, FHABA As Single, PGY As Single, hh As Single
+        Dim mojioo As Font = Nothing, WFT As Font = Nothing, Gr As Graphics = Nothing
         Try
             Dim n As Single   'カウンタ
             Dim L As Integer '縦カウンタ
 
             Dim C05 As Double = 0.5 '線分にくっつく分
-            Dim mojioo As Font = New Font(NowPictureBox.Font.FontFamily, Pointfmm(MojisizeA))
-            Dim WFT As Font = New Font(NowPictureBox.Font.FontFamily, Pointfmm(MojisizeA))   '表の寸法に使うフォント
-
             Dim tEpData As NaiyoData
             ' A custom NaiyoData supplies per-cell fonts; otherwise every cell uses WFT.
-            If CustomNaiyoFlag Then tEpData = CustomNaiyo Else tEpData = New NaiyoData(Naiyo, WFT)
 
             ' The page unit is millimetres so that MeasureString widths share the unit of the
             ' drawing coordinates.
-            Dim Gr As Graphics = Graphics.FromImage(canvas) '寸法を取るためのグラフィックスオブジェクト
+            Gr = Graphics.FromImage(canvas) '寸法を取るためのグラフィックスオブジェクト
             Gr.PageUnit = GraphicsUnit.Millimeter
 
             Dim Liset As New List(Of WidthEntry)
@@ -201,8 +198,8 @@ Partial Module ReportPrinter
             Next
 
             ' When no size is given, the largest size from 4 down to 1 (in steps of 0.05) is
-            ' chosen for which the text of row 2, columns 1 to 20, fits. The fonts above were
-            ' already built, so the chosen size changes only the line pitch KY. If no size fits,
+            ' chosen for which the text of row 2, columns 1 to 20, fits. The fonts are built
+            ' after this, so the chosen size sets both the fonts and the line pitch KY. If no size fits,
             ' MojisizeA stays 0.
             If MojisizeA = 0 Then
                 Dim Qnai As Single = 0
@@ -214,6 +211,9 @@ Partial Module ReportPrinter
                     If Qnai < (Icolumsu * 2 * 4) / n / POINTSET Then MojisizeA = n : Exit For
                 Next
             End If
+            mojioo = New Font(NowPictureBox.Font.FontFamily, Pointfmm(MojisizeA))
+            WFT = New Font(NowPictureBox.Font.FontFamily, Pointfmm(MojisizeA))   '表の寸法に使うフォント
+            If CustomNaiyoFlag Then tEpData = CustomNaiyo Else tEpData = New NaiyoData(Naiyo, WFT)
             '      1行にするかそれ以上にするか
             If Naiyo(1, 1) <> "" Or Naiyo(1, 2) <> "" Then
                 yoko = 1
@@ -549,9 +549,12 @@ Partial Module ReportPrinter
             Xfx2 = PMX2    '外枠の右下座標（枠を含む）
             Yfy1 = PGY  ' 外枠の下座標（枠を含む）
 
-            Gr.Dispose()
         Catch ex As Exception
             Throw ex
+        Finally
+            If Gr IsNot Nothing Then Gr.Dispose()
+            If WFT IsNot Nothing Then WFT.Dispose()
+            If mojioo IsNot Nothing Then mojioo.Dispose()
         End Try
 
     End Sub
