@@ -96,7 +96,7 @@ Partial Module ReportPrinter
 				FileNameKey = VB.Mid(ParameterItems(J), RowIndex + 1, 10)
 				' Centres the name in a width of 10 as measured by LenMbcs, with the odd space
 				' going right. A width of 7 gives 1 space left and 2 right.
-				_columnIndex = 10 - LenMbcs(FileNameKey)
+				_columnIndex = Math.Max(0, 10 - LenMbcs(FileNameKey))
 				_columnIndex2 = _columnIndex \ 2
 				_pageRow = _columnIndex - _columnIndex2
 				Naiyo(2, J + 2) = Space(_columnIndex2) & VB.Mid(ParameterItems(J), RowIndex + 1, 10) & Space(_pageRow)
@@ -237,9 +237,9 @@ Partial Module ReportPrinter
 					_columnIndex = 18
 				End If
 				DrawTable(PageX1 + _columnIndex, 0, 0, Mojisize, 0, 0, False, Nothing)
-				' In mode 2 the row only advances after the right-hand table or the final total,
-				' so the pair shares one height.
-				If IyoshiTY = 1 Or (IyoshiTY = 2 And (RowIndex Mod 2 = 0 Or RowIndex = PIKOMOKU + 1)) Then
+				' In mode 2 the row only advances after the right-hand table, the final total or
+				' the only table, so the pair shares one height.
+				If IyoshiTY = 1 Or (IyoshiTY = 2 And (RowIndex Mod 2 = 0 Or RowIndex = PIKOMOKU + 1 Or PIKOMOKU = 1)) Then
 					CurrentValue = CurrentValue + TATEP(1) + TATEP(2)
 				End If
 				' The last table only needs room for the two summary lines that follow. Otherwise
@@ -264,8 +264,8 @@ Partial Module ReportPrinter
 		CurrentValue = CurrentValue + 1
 		If PINEN > 0 Then
 			ttl = Space(9) & "最大堆砂量" & ChrW(12288) & ChrW(12288) & " " & " Vmax=" & format2(PvRateTotals(PINEN), "#,###,##0") & "(m3)"
+			PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
 		End If
-		PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
 		PRPAGE(1)
 	End Sub
 	
@@ -408,11 +408,8 @@ Partial Module ReportPrinter
         CurrentValue = CurrentValue + IR1
         '-- -- -
         Ikosu = 17
-		If CurrentValue + Ikosu > Igyosu Then
-			PRPAGE(1)
-		End If
-		' PrintNewPage runs either way, so section 3 always starts on a fresh page. PRPAGE runs
-		' only when 17 rows no longer fit.
+		PRPAGE(1)
+		' Section 3 always starts on a fresh page, and the page is counted.
 		PrintNewPage()
 		CurrentValue = -2
 		CurrentValue = CurrentValue + 2
