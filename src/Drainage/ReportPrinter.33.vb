@@ -61,7 +61,8 @@ Partial Module ReportPrinter
 
     Public Sub TOKUMOJI_PIkyodo1print(ByRef J0 As Integer, ByRef J As Integer, ByRef BUNBOL As Single, ByRef JJA As Single, ByRef BUNSHIL As Single)
 
-        Dim g As System.Drawing.Graphics = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
+        Dim measureBitmap As New Bitmap(NowPictureBox.Width, NowPictureBox.Height)
+        Dim g As System.Drawing.Graphics = Graphics.FromImage(measureBitmap)
         g.PageUnit = GraphicsUnit.Millimeter
         ' Replaces the font on NowPictureBox itself, so every later measurement from it uses the
         ' 4-point-mm size.
@@ -90,6 +91,7 @@ Partial Module ReportPrinter
         If JJA <> 0 Then J = (18 - Int(BUNSHIL / JJA)) / 2
         FileNameKey = Space$(J) & FileNameKey & Space$(J)
         g.Dispose()
+        measureBitmap.Dispose()
 
     End Sub
 
@@ -295,7 +297,7 @@ Partial Module ReportPrinter
         If Math.Sign(IrbTotal) >= 0 Then BestYearText = "+" Else BestYearText = "-"
         IRBDMY = Math.Abs(IrbTotal)
         FileNameKey = format2(IraTotal, "#####0.000")
-        JJ3 = "t^^" & Kyodo2Label & " " & BestYearText & format2(IRBDMY, KOUUBS)
+        JJ3 = "t^^" & Kyodo1Label & " " & BestYearText & format2(IRBDMY, KOUUBS)
         TOKUMOJI_PIkyodo2print(J0, J, Pict, JJA, BUNSHIL, BUNBOL)
         ' Column 3 is the original formula and column 5 the calculated one, matching the headers
         ' set in PR1.
@@ -312,7 +314,8 @@ Partial Module ReportPrinter
 
     Public Sub TOKUMOJI_PIkyodo2print(ByRef J0 As Integer, ByRef J As Integer, ByRef Pict As PictureBox, ByRef JJA As Single, ByRef BUNSHIL As Single, ByRef BUNBOL As Single)
 
-        Dim g As System.Drawing.Graphics = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
+        Dim measureBitmap As New Bitmap(NowPictureBox.Width, NowPictureBox.Height)
+        Dim g As System.Drawing.Graphics = Graphics.FromImage(measureBitmap)
         g.PageUnit = GraphicsUnit.Millimeter
         NowPictureBox.Font = New Font(NowPictureBox.Font.FontFamily, Pointfmm(4))
 
@@ -336,6 +339,7 @@ Partial Module ReportPrinter
         FileNameKey = Space$(J) & FileNameKey & Space$(J)
 
         g.Dispose()
+        measureBitmap.Dispose()
 
     End Sub
 
