@@ -206,7 +206,7 @@ Partial Module ReportPrinter
                     _valueLabel = "30"
                     _formulaTail = format2(SENSD, "#####0.000")
                     DrawFraction(Pict, XXX1, PageY1 + CurrentValue * 5, _formulaLabel, _valueLabel, _formulaTail, 4.0!)
-                    ttl = " = " & format2(SKEI1, "##0.000") : PrnText(XXX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4.0#, 0) : CurrentValue = CurrentValue + 2
+                    ttl = " = " & format2(SKEI1SS, "##0.000") : PrnText(XXX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4.0#, 0) : CurrentValue = CurrentValue + 2
                     ttl = Space(14) & "円筒の直径 D(cm)= " & format2(SENSD, "#####0.000")
                     PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4.0#, 0)
                     If SICHIKA = 1 Then
