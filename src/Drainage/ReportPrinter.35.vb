@@ -61,7 +61,7 @@ Partial Module ReportPrinter
 		ttl = "直接流出域 A2=" + format2(SMENSEKI2 / 10000.0#, "##0.0000") + "ha､f2=" + format2(SFCAS2, "0.000")
 		Call PrnText(IXGEN + 2700 * mmPertwip, IYGEN - 500 * mmPertwip + 2.5, 0, ttl, 0, 3, 0)
 
-		ttl = "区域計 A=" + format2(SMENSEKI / 10000.0#, "##0.0000") + "ha､f=" + format2(SFCAS2, "0.000")
+		ttl = "区域計 A=" + format2(SMENSEKI / 10000.0#, "##0.0000") + "ha､f=" + format2(SFCASM, "0.000")
 		Call PrnText(IXGEN + 1400 * mmPertwip, IYGEN - 300 * mmPertwip + 2.5, 0, ttl, 0, 3, 0)
 
 		ttl = "浸透施設"
