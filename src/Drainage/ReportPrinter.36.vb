@@ -174,7 +174,7 @@ jumprizon:
                     If DrainageState.IPCOMAX(DrainageState.RowIndex + 1, 1) <> 0 Then
                         ' The free-fall flow of the row below is printed at grid column
                         ' CrossSectionCount minus this row's column count.
-                        If DrainageState.PCS(DrainageState.RowIndex + 1, 1, DrainageState.IPCOMAX(DrainageState.RowIndex + 1, 1)) <> 0 Then
+                        If DrainageState.PCS(DrainageState.RowIndex + 1, DrainageState.MIKEBANGO(DrainageState.RowIndex + 1, 5), DrainageState.IPCOMAX(DrainageState.RowIndex + 1, 1)) <> 0 Then
                             DrainageState.ttl = " " & PrintRenderer.format2(DrainageState.PCS(DrainageState.RowIndex + 1, DrainageState.MIKEBANGO(DrainageState.RowIndex + 1, 5), DrainageState.IPCOMAX(DrainageState.RowIndex + 1, 1)), SEIDOSH) & " "
                             PrintRenderer.PrnTani(DrainageState.XGrid1(18, DrainageState.CrossSectionCount - DrainageState.MikeRowCounts(DrainageState.RowIndex)), DrainageState.YGrid1(18, DrainageState.RowIndex), mojipitch, DrainageState.ttl, 0, HOKANPT, 0)
                         End If
@@ -348,21 +348,21 @@ jumprizon:
             DrainageState.ttl = "池 " & DrainageState.ttl & "の水位が水位-容量の最大値をOver"
             ' After the loop RowIndex is MIKEDAN + 1, so RowIndex - 1 is the last row, and
             ' CaseIndex is whatever the loop set last. The warning lines hang below the last
-            ' pond's block and add the final _columnIndex line count to their height.
-            PrintRenderer.PrnTani(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + _columnIndex + HOKANPT, DrainageState.Iinelong - DrainageState.XGrid1(10, DrainageState.CaseIndex), DrainageState.ttl, 0, HOKANPT, 12)
+            ' pond's block and add the final _columnIndex line count, in line heights, to their height.
+            PrintRenderer.PrnTani(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + HOKANPT * _columnIndex + HOKANPT, DrainageState.Iinelong - DrainageState.XGrid1(10, DrainageState.CaseIndex), DrainageState.ttl, 0, HOKANPT, 12)
         End If
         If BasinState.SideWeirCalcMode = 1 And (DrainageState.QphTable(DrainageState.CurrentRow, DrainageState.ColumnIndex2) = 11 Or DrainageState.QphTable(DrainageState.CurrentRow, DrainageState.ColumnIndex2) = 12) Then
             If BasinState.ISHU > 0 Then
                 ' This increment also moves the supercritical-flow line one step down.
                 _columnIndex = _columnIndex + 1
                 DrainageState.ttl = " 不等流計算収れん無しが" & BasinState.ISHU & "計算水位で発生､結果は不適"
-                PrintRenderer.PrnTani(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + _columnIndex + HOKANPT * 2, 50, DrainageState.ttl, 0, HOKANPT, 12)
+                PrintRenderer.PrnTani(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + HOKANPT * _columnIndex + HOKANPT * 2, 50, DrainageState.ttl, 0, HOKANPT, 12)
             End If
             ' The supercritical warning needs both a Froude maximum above 1 and more than 100
             ' supercritical levels.
             If BasinState.FROMAX > 1 And BasinState.FRONO > 100 Then
                 DrainageState.ttl = " 射流(ﾌﾙｰﾄﾞ数>1:ﾌﾙｰﾄﾞ数最大" + PrintRenderer.format2(BasinState.FROMAX, "###0.0") + "､射流水位数" + PrintRenderer.format2(BasinState.FRONO, "######0") + ")"
-                PrintRenderer.PrnText(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + _columnIndex + HOKANPT * 3, 50, DrainageState.ttl, 0, HOKANPT, 12)
+                PrintRenderer.PrnText(DrainageState.XGrid1(10, DrainageState.CaseIndex) + 5, DrainageState.YGrid1(10, DrainageState.RowIndex - 1) + HOKANPT * 2 + HOKANPT * _columnIndex + HOKANPT * 3, 50, DrainageState.ttl, 0, HOKANPT, 12)
             End If
         End If
 
