@@ -495,7 +495,7 @@ Partial Module ReportPrinter
                                                             ' gives 7 rows with +1.5 but 6 with +0.9. If
                                                             ' TtpchValue is not positive, DataCount keeps its
                                                             ' previous value.
-                                                            If PC(CurrentRow, ColumnIndex2, IDECOSU(CurrentRow, ColumnIndex2, ICT)) = 0 And PoXValues(IORSU(CurrentRow, ColumnIndex2) + 2, IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = 0 And PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) <> 0 And PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT) - 1, ICT) And PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) <> 0 And PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT) - 1, ICT) Then
+                                                            If IDECOSU(CurrentRow, ColumnIndex2, ICT) > 0 AndAlso (PC(CurrentRow, ColumnIndex2, IDECOSU(CurrentRow, ColumnIndex2, ICT)) = 0 And PoXValues(IORSU(CurrentRow, ColumnIndex2) + 2, IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = 0 And PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) <> 0 And PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = PvValues(IDECOSU(CurrentRow, ColumnIndex2, ICT) - 1, ICT) And PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) <> 0 And PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT), ICT) = PhValues(IDECOSU(CurrentRow, ColumnIndex2, ICT) - 1, ICT)) Then
                                                                 If ISUIHOTABLE = 1 Then
                                                                     DataCount = Int(RikValue(CurrentRow, ColumnIndex2) / TtpchValue + 1.5)
                                                                 Else
@@ -552,10 +552,10 @@ Partial Module ReportPrinter
                                                     ' prints. The denominator assumes ten ticks per
                                                     ' facility and case. For example, J 2, TickCount 3
                                                     ' and IORDMY 1 give 60 ticks, so w = 6 shows 10%.
-                                                    ' ProgressBar.Value must stay within
-                                                    ' Minimum..Maximum.
+                                                    ' The ticks can outrun this estimate, so the value is
+                                                    ' capped at Maximum.
                                                     w = w + 1
-                                                    Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                    Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
 
                                                     If StartIndex(2) = 1 Then
                                                         IPG += 1
@@ -567,7 +567,7 @@ Partial Module ReportPrinter
                                                         ICHC8 = 0
                                                     End If
                                                     w = w + 1
-                                                    Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                    Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                                     If StartIndex(3) = 1 Then
                                                         IPG += 1
                                                         If KAI = 1 Then
@@ -581,7 +581,7 @@ Partial Module ReportPrinter
                                                         ICHC8 = 0
                                                     End If
                                                     w = w + 1
-                                                    Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                    Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                                     If (StartIndex(4) = 1) Then
                                                         If KAI = 1 Then
                                                             ' A side-weir facility gets the runoff page only
@@ -616,7 +616,7 @@ Partial Module ReportPrinter
                                                         ICHC8 = 0
                                                     End If
                                                     w = w + 1
-                                                    Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                    Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                                 End If
                                                 If ISUIHOTABLE = 2 Then
                                                     If (StartIndex(5) = 1) Then
@@ -630,7 +630,7 @@ Partial Module ReportPrinter
                                                         End If
                                                     End If
                                                     w = w + 1
-                                                    Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                    Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                                 End If
 
                                                 If (StartIndex(6) = 1) Then
@@ -650,7 +650,7 @@ Partial Module ReportPrinter
                                                     End If
                                                 End If
                                                 w = w + 1
-                                                Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                                 If StartIndex(7) = 1 Then
                                                     If KAI = 1 Then
                                                         IPG += 1
@@ -676,7 +676,7 @@ Partial Module ReportPrinter
                                                     End If
                                                 End If
                                                 w = w + 1
-                                                Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                                Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                             End If
                                         Next ICT
                                         ' Pages 8 to 10 print once per facility, after all cases,
@@ -696,7 +696,7 @@ Partial Module ReportPrinter
                                                 End If
                                             End If
                                             w = w + 1
-                                            Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                            Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                             ' IndexMain selects the curve set before
                                             ' DrawFloodGraph. Side weirs use 7 or 6 by
                                             ' StorageType. Others use 5 when ISIN is 1, 2 or 5 or
@@ -718,7 +718,7 @@ Partial Module ReportPrinter
                                                 Call DrawFloodGraph(Pict1, 0)
                                             End If
                                             w = w + 1
-                                            Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                            Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
                                             If (StartIndex(10) = 1) Then
 
                                                 If KAI = 1 Then
@@ -728,7 +728,7 @@ Partial Module ReportPrinter
                                                 End If
                                             End If
                                             w = w + 1
-                                            Progres.Value = (w / (J * TickCount * IORDMY * 10) * 100)
+                                            Progres.Value = Math.Min(Progres.Maximum, w / (J * TickCount * IORDMY * 10) * 100)
 
                                         End If
                                     End If
