@@ -33,7 +33,7 @@ Partial Module ReportPrinter
         Dim SE As Single
         Dim PKI1 As Single
         Dim DV As Integer
-        Dim PP1 As Single
+        Static PP1 As Single
         Dim IKUTSU1 As Integer
         Dim IC1, IC2 As Integer
         Dim ISU As Single
@@ -327,7 +327,7 @@ Partial Module ReportPrinter
                 Next
 
                 ' CB counts the points lying at the lowest level DX. B1 and DH become the indices
-                ' of the bottom segment's two ends. With two lowest points, that segment is the
+                ' of the bottom segment's two ends. With two or more lowest points, that segment is the
                 ' pair ending at the last one, CDL - 1 and CDL.
                 Select Case CB
                     Case 1
@@ -348,7 +348,7 @@ Partial Module ReportPrinter
                             B1 = CB
                             DH = CDL
                         End If
-                    Case 2
+                    Case Is >= 2
                         '最低点が２カ所場合
                         B1 = CDL - 1
                         DH = CDL
