@@ -338,7 +338,7 @@ Partial Module ReportPrinter
 
             DrawFraction(SankakuSiki, XXX1, PageY1 + (CurrentValue * 5), _formulaLabel, _valueLabel, _formulaTail, Mojisize)
 
-            _formulaLabel = "R(i-4)+ R(i-5)"
+            _formulaLabel = "R(i-4)+ R(i-5)+"
             _valueLabel = "8"
             _formulaTail = "9"
 
