@@ -190,8 +190,8 @@ Partial Module ReportPrinter
                     myFontSize = CharSizeAdjust(ttl, Font_print, Xl)
                     PrnText(sx, PageY1 + 35 - I4 + (CurrentValue * 5) + ((Font_print.Size - myFontSize) / 2), 0, ttl, 0, myFontSize, 0)
                 End If
-                ttl = RYNAME
             End If
+            ttl = RYNAME
 
             Dim IX0, IY0, IY00 As Integer
             Select Case IyoshiTY
@@ -223,6 +223,7 @@ Partial Module ReportPrinter
 
             ''''''''''第１ページ作成''''''''''
             PrnBox(PageX1 + IX0, PageY1 + IY0, PageX2 - IX0 - 5, PageY2 - IY00, 0.4, 0, 0)
+            Font_print.Dispose()
             ''''''''''第１ページ作成''''''''''
 
             If ILASTP = 1 Then
@@ -333,7 +334,7 @@ Partial Module ReportPrinter
 
                 Next
                 ' ILASTP = 2 marks this section as the report's last, so no blank page follows it.
-                If CaseIndex = IKEIN And ILASTP = 2 Then
+                If CaseIndex + 5 > IKEIN And ILASTP = 2 Then
                     PRPAGE(1)
 
                 Else
@@ -431,7 +432,7 @@ Partial Module ReportPrinter
                 End If
             Next
             ' ILASTP = 3 marks this section as the last, so no trailing page is started.
-            If CaseIndex = IKEIN And ILASTP = 3 Then
+            If CaseIndex + 5 > IKEIN And ILASTP = 3 Then
                 PRPAGE(1)
             Else
 
