@@ -439,9 +439,14 @@ S07:
                     End Select
                 End If
                 ' The legend is printed once, at the first slot, and then the page ends, so each
-                ' group of durations ends on its own page.
+                ' group of durations ends on its own page. After the last group, when ILASTP is 5,
+                ' no new page is opened.
                 PrnText(Xx1, PageY1 + CurrentValue * ScaleFactor, 0, ttl, 0, Mojisize, 0)
-                PRPAGE(1) : PrintNewPage() : CurrentValue = 0
+                If RowIndex + SENK > IKEIN And ILASTP = 5 Then
+                    PRPAGE(1)
+                Else
+                    PRPAGE(1) : PrintNewPage() : CurrentValue = 0
+                End If
 
             End If
             ' One graph is drawn for each duration in the group. CurrentValue and IJKN carry the
@@ -451,9 +456,9 @@ S07:
                     If ColumnIndex > IKEIN Then Exit For
                     CurrentValue = ColumnIndex : IJKN = ColumnIndex
                     RitKakuritugraph(PR4, PR4, PR4, PR4)
-                    ' When RowIndex is the last duration, this is the group's last slot, and
-                    ' ILASTP is 5, the page is flushed with no new page opened after it.
-                    If (RowIndex = IKEIN) And (ColumnIndex = RowIndex + SENK - 1) And (ILASTP = 5) Then
+                    ' When ColumnIndex is the last duration and ILASTP is 6, the page is flushed
+                    ' with no new page opened after it.
+                    If (ColumnIndex = IKEIN) And (ILASTP = 6) Then
                         PRPAGE(1)
                     Else
                         PRPAGE(1) : PrintNewPage() : CurrentValue = 0
