@@ -12,7 +12,8 @@ Partial Module ReportPrinter
         Dim GX0!, GY0!
         Dim iLine%, iCnt%
 
-        P1 = Graphics.FromImage(New Bitmap(Pict1.Width, Pict1.Height))
+        Dim Bmp As New Bitmap(Pict1.Width, Pict1.Height)
+        P1 = Graphics.FromImage(Bmp)
         Wrt = New Pen(Drawing.Color.Black)
 
         'グラフ用紙-------------------------------------------
@@ -108,7 +109,7 @@ Partial Module ReportPrinter
                 For ColumnIndex = 1 To 1440 Step 10
 
                     '外れ値を描かない
-                    If Not (ColumnIndex < 5 Or RITRI(RowIndex, ColumnIndex) > 300 Or DMY_Y1 < 0 Or DMY_Y1 > 300) Then
+                    If Not (ColumnIndex < 5 Or RITRI(RowIndex, ColumnIndex) < 0 Or RITRI(RowIndex, ColumnIndex) > 300 Or DMY_Y1 < 0 Or DMY_Y1 > 300) Then
                         ' Joins the previous sample to this one. The first sample, which has no
                         ' previous point, and any value outside 0 to 300 are not drawn.
                         PrnLine(IXGEN + XXX0 * DMY_X0, PzY2Values(1) - DMY_Y1 * YYY0, IXGEN + XXX0 * ColumnIndex, PzY2Values(1) - RITRI(RowIndex, ColumnIndex) * YYY0, PRITPP, 0, ICOLR(3))
@@ -199,6 +200,8 @@ Partial Module ReportPrinter
         Else
             Call PRPAGE(1)
         End If
+
+        Wrt.Dispose() : P1.Dispose() : Bmp.Dispose()
 
     End Sub
 
