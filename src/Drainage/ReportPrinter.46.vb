@@ -31,6 +31,7 @@ Partial Module ReportPrinter
             ' The printer path hands the three text pieces to DrawFraction and exits, so none of
             ' the screen layout below applies.
             DrawFraction(Pict, IX, IY, _formulaLabel, _valueLabel, _formulaTail, Mojisize)
+            p.Dispose() : Font.Dispose()
             Exit Sub
         End If
         ' The fraction bar ends 1100 twips right of GX1, at GY1 + 95, between the numerator at GY1
@@ -64,6 +65,7 @@ Partial Module ReportPrinter
         P1 = New Point(CInt(VB6.TwipsToPixelsX(X)), CInt(VB6.TwipsToPixelsY(Y)))
         ' Spaces are removed so the sign sits against the number.
         g.DrawString((FileNameKey + format2(RBDMY1, KOUUBS)).Replace(Space(1), String.Empty), Font, Brushes.Black, P1)
+        p.Dispose() : Font.Dispose()
 
     End Sub
     Public Sub RitSHERP2(Pict As PictureBox, IX As Single, IY As Single, g As Graphics)
@@ -78,6 +80,7 @@ Partial Module ReportPrinter
             _valueLabel = format2(RADMY, "0.000")
             _formulaTail = " t^^" + RNDMYS + " "
             DrawFraction(Pict, IX, IY, _formulaLabel, _valueLabel, _formulaTail, Mojisize)
+            p.Dispose() : Font.Dispose()
             Exit Sub
         End If
 
@@ -98,6 +101,7 @@ Partial Module ReportPrinter
         X = GX1 + 600 : Y = GY1 + 100
         ' %S and %N bracket the exponent, the superscript part of the Sherman denominator.
         xprint(Pict, ("t%S" + RNDMYS + "%N").Replace(Space(1), String.Empty), g, CInt(VB6.TwipsToPixelsX(X)), CInt(VB6.TwipsToPixelsY(Y)), RSU1, Font)
+        p.Dispose() : Font.Dispose()
 
     End Sub
 
@@ -121,6 +125,7 @@ Partial Module ReportPrinter
             _formulaTail = "t " + FileNameKey + format2(RBDMY1, KOUUBS)
 
             DrawFraction(Pict, IX, IY, _formulaLabel, _valueLabel, _formulaTail, Mojisize)
+            p.Dispose() : Font.Dispose()
             Exit Sub
         End If
 
@@ -150,6 +155,7 @@ Partial Module ReportPrinter
         X = GX1 + 150 + 60 : Y = GY1 + 100
         P1 = New Point(CInt(VB6.TwipsToPixelsX(X)), CInt(VB6.TwipsToPixelsY(Y)))
         xprint(Pict, ("t " + FileNameKey + format2(RBDMY1, KOUUBS)).Replace(Space(1), String.Empty), g, CInt(VB6.TwipsToPixelsX(X)), CInt(VB6.TwipsToPixelsY(Y)), RSU1, Font)
+        p.Dispose() : Font.Dispose()
     End Sub
     Public Sub RitKyodosikigraphD(Pict1 As PictureBox, Pict2 As Label, pict3 As Label, Pict4 As Label)
         Dim Y1 As Integer
@@ -159,6 +165,7 @@ Partial Module ReportPrinter
         Dim p As Pen
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor      ' 砂時計の表示
         If IPICPRN <> 1 Then
+            If Pict1.Image IsNot Nothing Then Pict1.Image.Dispose()
             Pict1.Image = Nothing
             If IJKM = 1 Then
                 FileNameKey = "全確率"
@@ -201,6 +208,7 @@ Partial Module ReportPrinter
         P1 = New Point(CInt(VB6.TwipsToPixelsX(ix)), CInt(VB6.TwipsToPixelsY(iy)))
         gPic.DrawString("度", ff2, Brushes.Black, P1)
         ix = 0 : iy = 3000
+        ff2.Dispose()
         ff2 = New Font(Pict1.Font.FontFamily, 9)
         P1 = New Point(CInt(VB6.TwipsToPixelsX(ix)), CInt(VB6.TwipsToPixelsY(iy)))
         gPic.DrawString("(mm/hr)", ff2, Brushes.Black, P1)
@@ -226,16 +234,16 @@ Partial Module ReportPrinter
                     ' Each segment joins the previous sample (Y1, Gr) to this one. Gr and Y1 carry
                     ' over from the last row, so the ColumnIndex < 5 test, true only for the first
                     ' sample at 1, keeps one curve from joining the next. Segments with either end
-                    ' above 300 mm/hr, or with a negative previous value, are left out, clipping
-                    ' at the axis top.
-                    If Not (ColumnIndex < 5 Or RITRI(RowIndex, ColumnIndex) > 300 Or Gr < 0 Or Gr > 300) Then
-                        Dim curvePen As New Pen(QBColorToColor(ICOLR(3)))
+                    ' outside 0 to 300 mm/hr are left out, clipping at the axis top.
+                    If Not (ColumnIndex < 5 Or RITRI(RowIndex, ColumnIndex) < 0 Or RITRI(RowIndex, ColumnIndex) > 300 Or Gr < 0 Or Gr > 300) Then
+                        Using curvePen As New Pen(QBColorToColor(ICOLR(3)))
                         P1 = New Point(CInt(VB6.TwipsToPixelsX(IXGEN + (40 + Y1 * 0.4) * XGIKU)), CInt(VB6.TwipsToPixelsY(IYGEN + (350 - Gr) * YGIKU)))
                         ' Time maps to x as 40 + 0.4 t, e.g. the last sample t = 1431 lands at
                         ' 612.4, inside the axis end at 640. Intensity maps to y as 350 - i, so 0
                         ' sits at 350 and 300 at 50.
                         P2 = New Point(CInt(VB6.TwipsToPixelsX(IXGEN + (40 + ColumnIndex * 0.4) * XGIKU)), CInt(VB6.TwipsToPixelsY(IYGEN + (350 - RITRI(RowIndex, ColumnIndex)) * YGIKU)))
                         gPic.DrawLine(curvePen, P1, P2)
+                        End Using
                     End If
                     Gr = RITRI(RowIndex, ColumnIndex) : Y1 = ColumnIndex
                 Next ColumnIndex
@@ -295,6 +303,7 @@ Partial Module ReportPrinter
             P2 = New Point(CInt(VB6.TwipsToPixelsX(IXGEN + (40 + 40 * (i - 1)) * XGIKU)), CInt(VB6.TwipsToPixelsY(IYGEN + 355 * YGIKU)))
             gPic.DrawLine(p, P1, P2)
             X2 = IXGEN + (35 + 40 * (i - 1) - 7) * XGIKU : Y2 = IYGEN + 360 * YGIKU
+            ff2.Dispose()
             ff2 = New Font(Pict1.Font.FontFamily, 10)
             P1 = New Point(CInt(VB6.TwipsToPixelsX(X2)), CInt(VB6.TwipsToPixelsY(Y2)))
             ' Str puts a leading space before a non-negative number, and Mid from 2 drops it. Four
@@ -303,6 +312,7 @@ Partial Module ReportPrinter
         Next
         For i = 1 To 6
             X2 = IXGEN + 10 * XGIKU : Y2 = IYGEN + (350 - 50 * i - 6) * YGIKU
+            ff2.Dispose()
             ff2 = New Font(Pict1.Font.FontFamily, 10)
             P1 = New Point(CInt(VB6.TwipsToPixelsX(X2)), CInt(VB6.TwipsToPixelsY(Y2)))
             ' This uses the same leading-space trim. Three characters fit 300, the top label.
@@ -321,7 +331,10 @@ Partial Module ReportPrinter
         End If
         Cursor.Current = System.Windows.Forms.Cursors.Default
         gPic.Dispose()
+        ff2.Dispose()
+        Dim oldImage As Image = Pict1.Image
         Pict1.Image = Pic
+        If oldImage IsNot Nothing AndAlso oldImage IsNot Pic Then oldImage.Dispose()
     End Sub
 
 End Module
