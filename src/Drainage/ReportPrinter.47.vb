@@ -51,8 +51,10 @@ Partial Module ReportPrinter
             Dim p As New Point(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(x1), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(y1))
             Dim Draw_Font As New Font(Pict1.Font.FontFamily, 16) 'フォントの作成
             g.DrawString("超過確率図(" & CategoryIndex(ColumnIndex) & ITANIS & ")", Draw_Font, Brushes.Black, p)
+            Draw_Font.Dispose()
 
         Else
+            If Pict1.Image IsNot Nothing Then Pict1.Image.Dispose()
             Pict1.Image = Nothing
             Pict2.Text = "超過確率図(" & CategoryIndex(IJKN) & ITANIS & ")"
             pict3.Text = format2(CategoryIndex(IJKN), "##0") & ITANIS
@@ -67,6 +69,7 @@ Partial Module ReportPrinter
         x1 = 1400
         y1 = 10
         p2 = New Point(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(x1), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(y1))
+        Draw_Font2.Dispose()
         Draw_Font2 = New Font(Pict1.Font.FontFamily, 10)
         g.DrawString("F(%)", Draw_Font2, Brushes.Black, p2)
         ' Horizontal grid: only rows whose CellNumbers is 1 or 3 get a line across the plot area
@@ -546,6 +549,7 @@ Partial Module ReportPrinter
                             x1 = Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsX(p_1.X)
                             y1 = Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsY(p_1.Y)
                     End Select
+                    p4.Dispose()
                 End If
 ' Skipped Gumbel rows land here without drawing anything or moving x1/y1.
 A_1580:
@@ -635,8 +639,8 @@ A_1580:
                     End If
                 Next _columnIndex
 A_4760:
-                ' Reached both by the jump and when the loop ends, so Y here always comes from U4.
-                Y = (350 - ((U4 - U0) / 0.1 * Vv))
+                ' Reached both by the jump and when the loop ends; Y stays 0 when no rows bracket Fa.
+                If Y <> 0 Then Y = (350 - ((U4 - U0) / 0.1 * Vv))
 
                 ' Marker radius in twips: 30 on screen, 10 in print. It is not scaled by
                 ' XGIKU/YGIKU.
@@ -653,6 +657,7 @@ A_4760:
                     Dim rc As New RectangleF(pt, sz)
                     g.FillEllipse(Brushes.Red, rc)
                     g.DrawEllipse(p7, rc)
+                    p7.Dispose()
                     x1 = Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsX(pt.X)
                     y1 = Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsY(pt.Y)
                 End If
@@ -660,9 +665,13 @@ A_4760:
         Next _columnIndex2
         System.Windows.Forms.Cursor.Current() = System.Windows.Forms.Cursors.Default          'マウスポインタを砂時計からもとに戻す
         ' The bitmap is shown only after all drawing is finished.
+        Dim oldImage As Image = Pict1.Image
         Pict1.Image = bm
-        ' Only the Graphics is disposed; bm stays in use as the image.
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        ' The drawing objects are disposed; bm stays in use as the image.
         g.Dispose()
+        Draw_Font2.Dispose()
+        p1.Dispose()
     End Sub
 
 End Module
