@@ -34,6 +34,8 @@ Partial Module ReportPrinter
 		' The returned point is 5 pixels past the overline at the original DrawPointY, so the
 		' caller can write the next term on the same baseline.
 		ruto3 = New Point(p2.X + 5, DrawPointY)
+		p.Dispose()
+		f.Dispose()
 		
 	End Function
 	
@@ -60,6 +62,8 @@ Partial Module ReportPrinter
 		
 		' The returned Y is 2 pixels lower than DrawPointY, unlike ruto3.
 		ruto4 = New Point(p2.X + 5, DrawPointY + 2)
+		p.Dispose()
+		f.Dispose()
 		
 	End Function
 	Public Sub KIMIP1(ByVal Pict As PictureBox)
@@ -97,7 +101,9 @@ Partial Module ReportPrinter
 		p5 = p4
 		Dim length3 As Integer = xprint(Pict, "a", g, p5.X, p5.Y, Wida, Pict.Font)
 		g.Dispose()
+		Dim oldImage As Image = Pict.Image
 		Pict.Image = bmp
+		If oldImage IsNot Nothing Then oldImage.Dispose()
 
 	End Sub
 	Public Sub KIMIP2()
@@ -144,7 +150,9 @@ Partial Module ReportPrinter
 		p5 = p4
 		Dim length3 As Integer = xprint(Pict, "a", g, p5.X, p5.Y, Wida, Pict.Font)
 		g.Dispose()
+		Dim oldImage As Image = Pict.Image
 		Pict.Image = bmp
+		If oldImage IsNot Nothing Then oldImage.Dispose()
 	End Sub
 	Public Sub ISIGP2()
 		
@@ -186,7 +194,9 @@ Partial Module ReportPrinter
 		p5 = p4
 		Dim length3 As Integer = xprint(Pict, "a", g, p5.X, p5.Y, Wida, Pict.Font)
 		g.Dispose()
+		Dim oldImage As Image = Pict.Image
 		Pict.Image = bmp
+		If oldImage IsNot Nothing Then oldImage.Dispose()
 	End Sub
 	Public Sub TALBP1(ByVal Pict As PictureBox)
 		' 台形分布部
@@ -217,7 +227,9 @@ Partial Module ReportPrinter
 		p5 = p4
 		Dim length3 As Integer = xprint(Pict, "a", g, p5.X, p5.Y, Wida, Pict.Font)
 		g.Dispose()
+		Dim oldImage As Image = Pict.Image
 		Pict.Image = bmp
+		If oldImage IsNot Nothing Then oldImage.Dispose()
 	End Sub
 	Public Sub SisetuDanmenB2(ByVal Pict1 As Control)
 		' 施設の設置
