@@ -337,9 +337,11 @@ Partial Module ReportPrinter
                     Ksx444 = SectionX44Values(SIMAX)
                 End If
                 CurrentValue = CurrentValue + 2
-                If SIMAX > 0 Then ttl = Space(3) & "= " & format2(LogSamples(SIMAX), "####0.000") & "^^" & RMN & " = " & _
+                If SIMAX > 0 Then
+                    ttl = Space(3) & "= " & format2(LogSamples(SIMAX), "####0.000") & "^^" & RMN & " = " & _
                     format2(Ksx444, "##,###,##0.000 ") & SST
-                PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                    PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                End If
                 ' With SIMMT = 1 the rainfall duration STKJ caps t. When STKJ is shorter than the
                 ' computed t, STKJ is adopted; otherwise the message gives the computed t
                 ' alongside the duration used.
@@ -379,8 +381,10 @@ Partial Module ReportPrinter
                 PrnText(XXX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
 
                 CurrentValue = CurrentValue + 2
-                If SIMAX > 0 Then ttl = Space(3) & "= " & format2(VelocityValues(SIMAX), "##,###,##0." & format2(3, "0")) & " (m3)"
-                PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                If SIMAX > 0 Then
+                    ttl = Space(3) & "= " & format2(VelocityValues(SIMAX), "##,###,##0.000") & " (m3)"
+                    PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                End If
 
                 If SIMAX > 0 Then
                     ' The extra rounded line appears only when SICSIN is 1 and the volume is 10000
@@ -416,7 +420,7 @@ Partial Module ReportPrinter
                     PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
                     CurrentValue = CurrentValue + 2
                     ttl = Space(0) & "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0") & SST & _
-                        "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0." & format2(3, "0")) & " (m3)である。"
+                        "､必要調節容量 Vi=" & format2(SVMAX, "##,###,##0.000") & " (m3)である。"
                     PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
                 End If 'Rem 静岡県基準以外の場合_1990/10/23
             ' Case 2 prints the same search result as case 1, with the intensity drawn in radical
@@ -443,7 +447,7 @@ Partial Module ReportPrinter
 
                 CurrentValue = CurrentValue + 2
                 ttl = Space(0) & "Viが最大となるtiとViの値は､ti=" & format2(SX4, "####,##0.0") & SST & "､必要調節容量 Vi=" & _
-                format2(SVMAX, "##,###,##0." & format2(3, "0")) & " (m3)である。"
+                format2(SVMAX, "##,###,##0.000") & " (m3)である。"
                 PrnTani(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
         End Select
 
