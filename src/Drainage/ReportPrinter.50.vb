@@ -343,8 +343,8 @@ Partial Module ReportPrinter
                 End If
             End If
         End If
-        ' Only model 3 draws the table at this point.
-        If SINTOMODEL(CurrentRow, ColumnIndex2) = 3 Then
+        ' Model 3, or the unsplit layout, draws the table at this point.
+        If SINTOMODEL(CurrentRow, ColumnIndex2) = 3 Or IyoshiTY <> 1 Then
             DrawTable(PageX1 + 12, 0, 0, Mojisize, 0, 0, False, Nothing)
             ' Uses up one table width plus 5 of the room left across the page.
             IyokoS -= Xfx2 - Xfx1 + 5
@@ -385,24 +385,24 @@ Partial Module ReportPrinter
                         NNN = NNN + 1
                         ' Pads KIKEMEI in place, the same as the first table.
                         If 14 - LenMbcs(KIKEMEI(CurrentRow, ColumnIndex2, I)) > 0 Then KIKEMEI(CurrentRow, ColumnIndex2, I) = KIKEMEI(CurrentRow, ColumnIndex2, I) & format2(14 - LenMbcs(KIKEMEI(CurrentRow, ColumnIndex2, I)), " ")
-                        Naiyo(1 + I + 2, 1) = KIKEMEI(CurrentRow, ColumnIndex2, I)
+                        Naiyo(1 + NNN + 2, 1) = KIKEMEI(CurrentRow, ColumnIndex2, I)
                         If ISINHYO(CurrentRow, ColumnIndex2) = 1 Then
-                            Naiyo(1 + I + 2, 2) = format2(KRC2(CurrentRow, ColumnIndex2, I), "####0.000")
-                            Naiyo(1 + I + 2, 3) = format2(KRC1(CurrentRow, ColumnIndex2, I), "####0.000") 'QCMM/HR
-                            Naiyo(1 + I + 2, 4) = format2(KRC3(CurrentRow, ColumnIndex2, I), "####0.000")
+                            Naiyo(1 + NNN + 2, 2) = format2(KRC2(CurrentRow, ColumnIndex2, I), "####0.000")
+                            Naiyo(1 + NNN + 2, 3) = format2(KRC1(CurrentRow, ColumnIndex2, I), "####0.000") 'QCMM/HR
+                            Naiyo(1 + NNN + 2, 4) = format2(KRC3(CurrentRow, ColumnIndex2, I), "####0.000")
                             If SINTOMODEL(CurrentRow, ColumnIndex2) = 3 Then
-                                Naiyo(1 + I + 2, 5) = format2(KUUGEKICHOM1(CurrentRow, ColumnIndex2, I), "####0.000") 'm3/Hr
-                                Naiyo(1 + I + 2, 6) = format2(KUUGEKICHOM2(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 7) = format2(KUUGEKICHOM3(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 8) = format2(SUITOM4(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 9) = format2(KRC4(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 10) = format2(SUITOM5(CurrentRow, ColumnIndex2, I), "##0.000")
+                                Naiyo(1 + NNN + 2, 5) = format2(KUUGEKICHOM1(CurrentRow, ColumnIndex2, I), "####0.000") 'm3/Hr
+                                Naiyo(1 + NNN + 2, 6) = format2(KUUGEKICHOM2(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 7) = format2(KUUGEKICHOM3(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 8) = format2(SUITOM4(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 9) = format2(KRC4(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 10) = format2(SUITOM5(CurrentRow, ColumnIndex2, I), "##0.000")
                             End If
                         Else
                             If SINTOMODEL(CurrentRow, ColumnIndex2) = 3 Then  '総空隙無し  2011/12/6 1
-                                Naiyo(1 + I + 2, 2) = format2(SUITOM4(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 3) = format2(KRC4(CurrentRow, ColumnIndex2, I), "####0.000")
-                                Naiyo(1 + I + 2, 4) = format2(SUITOM5(CurrentRow, ColumnIndex2, I), "##0.000")
+                                Naiyo(1 + NNN + 2, 2) = format2(SUITOM4(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 3) = format2(KRC4(CurrentRow, ColumnIndex2, I), "####0.000")
+                                Naiyo(1 + NNN + 2, 4) = format2(SUITOM5(CurrentRow, ColumnIndex2, I), "##0.000")
                             End If
                         End If '113011
                 End Select
@@ -481,6 +481,7 @@ Partial Module ReportPrinter
             Itate = 2
             TATEP(1) = 2
             TATEP(2) = 1
+            TATEP(3) = 0
             DrawTable(PageX1 + 12, 0, 0, Mojisize, 0, 0, False, Nothing)
             IyokoS -= Xfx2 - Xfx1 + 5
             If TATEMAX < TATEP(1) + TATEP(2) + TATEP(3) Then
