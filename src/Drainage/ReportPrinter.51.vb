@@ -256,8 +256,8 @@ Partial Module ReportPrinter
         Dim Fugo As String
         Dim Fugo1 As String
         Dim Kigo As Long
-        ' The test is strict, so a design intensity equal to the target takes the NO branch.
-        If STKYODO > STKYODOM Then
+        ' The test includes equality, so a design intensity equal to the target takes the OK branch.
+        If STKYODO >= STKYODOM Then
             Fugo = "≧"
             Fugo1 = "流域対策量より大きいのでＯＫ"
             Kigo = 0
