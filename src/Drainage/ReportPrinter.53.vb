@@ -159,7 +159,7 @@ Partial Module ReportPrinter
 		' routines is gone after this call.
 		FileNameKey = HiSintoHoseiPrint(11, J11, J21, DA, DB, DC, 0, 0, 0, 0, 0, 1, IHONKAN, ApplicableHeadCode)
 		
-		IYC = DanrakuPrint(FileNameKey, "@", (GX1 + 2), (GY1), (IYC), BAI, 2, Mojisize)
+		IYC = DanrakuPrint(FileNameKey, "@", (GX1 + 2 * BAI), (GY1), (IYC), BAI, 2, Mojisize)
 		
 	End Sub
 	
