@@ -124,7 +124,7 @@ Partial Module ReportPrinter
         ' the W dimension at GY1 + 30 BAI.
         CPRTLNO = 43
         CPRTLNO = CPRTLNO + 2
-        PX = 0 : PY = 0
+        PX = SINTATY(1 + 2, 2) : PY = SINYOKO(1 + 2, 2)
         '寸法計算出力
         If gg1 = 1 And Int(PX * 1000 + 0.5001) / 1000 = Int(PY * 1000 + 0.5001) / 1000 Or gg1 = 0 Then
             ttl = "正方形ます(底面浸透の場合)"
@@ -180,7 +180,7 @@ Partial Module ReportPrinter
             ST = HiSintoHoseiPrint(11, UNo, 1, 0, 0, 0, 0, 0, 0, 0, 0, 1, IHONKAN, 1)
             ' DanrakuPrint returns the row after the text it printed; later lines continue from
             ' that row.
-            CPRTLNO = DanrakuPrint(ST, "@", GX1 + 2, GY1, CPRTLNO, BAI, 2, Mojisize)
+            CPRTLNO = DanrakuPrint(ST, "@", GX1 + 2 * BAI, GY1, CPRTLNO, BAI, 2, Mojisize)
 
         End If
 
