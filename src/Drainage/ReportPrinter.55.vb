@@ -10,7 +10,6 @@ Partial Module ReportPrinter
 		Dim KOUSUU As Single
 		Dim ICOLOR As Long
 		Dim KBF As String
-		Dim JJ3 As String
 		Dim JJ4 As String
 		Dim JJ5 As String
 		Dim JJ6 As String
@@ -311,8 +310,8 @@ Partial Module ReportPrinter
 			GY2 = GY1 + 25 * BAI
 			PrnCircle((GX1 + 12.5 * BAI), (GY1 + 12.5 * BAI), 12.5 * BAI, 0, 0, PRITPB, 0, 0)
 			PrnCircle((GX1 + 12.5 * BAI), (GY1 + 12.5 * BAI), 8 * BAI, 0, 0, PRITPB, 0, 0)
-			PrnEllipse((GX1 + 9.5 * BAI), (GY1 + 9.5 * BAI), (GX1 + 11.5 * BAI), (GY1 + 15.5 * BAI), 0, 2 * 3.14 * BAI, PRITPP, 0, 0)
-			PrnEllipse((GX1 + 13.5 * BAI), (GY1 + 9.5 * BAI), (GX1 + 15.5 * BAI), (GY1 + 15.5 * BAI), 0, 2 * 3.14 * BAI, PRITPP, 0, 0)
+			PrnEllipse((GX1 + 9.5 * BAI), (GY1 + 9.5 * BAI), (GX1 + 11.5 * BAI), (GY1 + 15.5 * BAI), 0, 2 * 3.14, PRITPP, 0, 0)
+			PrnEllipse((GX1 + 13.5 * BAI), (GY1 + 9.5 * BAI), (GX1 + 15.5 * BAI), (GY1 + 15.5 * BAI), 0, 2 * 3.14, PRITPP, 0, 0)
 			TMPKN = "R=" & format2(SINTATY(2, 1), "#0.000") & "(m)"
 			SunposenP(1, GX1, (GY2 + 5 * BAI), GX2, (GY2 + 5 * BAI), TMPKN, 2, 1, Mojisize, 0)
 			TMPKN = format2(SINKANEN(2, 1), "#0.000") & "(m)"
