@@ -70,7 +70,7 @@ Partial Module ReportPrinter
         End If
 
         FileNameKey = HiSintoHoseiPrint(10, J11, J21, DA, DB, DC, 0, 0, 0, 0, 0, 0, IHONKAN, ApplicableHeadCode)
-        IYC = DanrakuPrint(FileNameKey, "@", (GX1 + (1 * 2)), GY1, IYC, BAI, 2, Mojisize)
+        IYC = DanrakuPrint(FileNameKey, "@", (GX1 + (2 * BAI)), GY1, IYC, BAI, 2, Mojisize)
 
     End Sub
 
