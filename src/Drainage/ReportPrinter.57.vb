@@ -143,7 +143,7 @@ Partial Module ReportPrinter
                         Mojisize = 3
                         OKUY = 4
                         OX = 10
-                    Case Is <= 3
+                    Case Else
 
                         GX1 = 5 * BAI
                         GY1 = 5 * BAI
@@ -578,7 +578,7 @@ Partial Module ReportPrinter
 
         ' For IHONKAN = 2, Uwids is never tested, so the void ratio is always printed as a value.
         If IHONKAN = 1 And Uwids = 1 Then
-            ttl = "空隙率" & format2(KUGEKIOLD(CurrentRow, ColumnIndex2, I1D, 1), "##0.0") & "(%)"
+            ttl = "空隙率" & format2(If(I1D > 0, KUGEKIOLD(CurrentRow, ColumnIndex2, I1D, 1), 0), "##0.0") & "(%)"
             FontD = 0
         ElseIf IHONKAN = 1 And Uwids = 0 Then
             ttl = "空隙率(%)"
@@ -592,7 +592,7 @@ Partial Module ReportPrinter
 
         If IHONKAN = 1 Then
             If Uwids = 1 Then
-                ttl = "土壌の飽和透水係数ko(Qt/Kt)=" & format2(KEIC2OLD(CurrentRow, ColumnIndex2, I1D, 1), "#0.0###") & "(m/hr)"
+                ttl = "土壌の飽和透水係数ko(Qt/Kt)=" & format2(If(I1D > 0, KEIC2OLD(CurrentRow, ColumnIndex2, I1D, 1), 0), "#0.0###") & "(m/hr)"
                 FontD = 0
             ElseIf Uwids = 0 Then
                 ttl = "土壌の飽和透水係数ko(Qt/Kt)(m/hr)"
@@ -614,7 +614,7 @@ Partial Module ReportPrinter
 
             ITangle = 0
             If Uwids = 1 Then
-                ttl = "敷高HL=" & format2(HLLOLD(CurrentRow, ColumnIndex2, I1D, 1), "###0.000") & "(m)"
+                ttl = "敷高HL=" & format2(If(I1D > 0, HLLOLD(CurrentRow, ColumnIndex2, I1D, 1), 0), "###0.000") & "(m)"
                 FontD = 0
                 ' X1 and Y1 hold offsets in BAI units here. For mode 1 the marker runs from GX2+26
                 ' BAI to GX2+28 BAI at GY2-2 BAI, and the text starts at GX2+29 BAI, GY2-1 BAI.
