@@ -71,7 +71,8 @@ Partial Module ReportPrinter
             ' Select Case takes the first matching branch, so each exact check must stay ahead of
             ' the next Case Is < bound. A width on a step prints that step only, and a width
             ' between steps prints both neighbours. For example, LBDDD = 12.5 prints W=10 and
-            ' W=20, while LBDDD = 20 prints W=20 only. Any width at or below 5 prints W=5 only.
+            ' W=20, while LBDDD = 20 prints W=20 only. Any width at or below 5 prints W=5 only,
+            ' and any width of 50 or more prints W=50 only.
             Select Case LBDDD
                 Case Is <= 5
                     WA5_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
@@ -97,6 +98,8 @@ Partial Module ReportPrinter
                     WA40_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
                 Case Is < 50
                     WA40_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
+                    WA50_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
+                Case Else
                     WA50_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
             End Select
         Else
@@ -155,6 +158,8 @@ Partial Module ReportPrinter
                     WB40_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
                 Case Is < 50
                     WB40_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
+                    WB50_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
+                Case Else
                     WB50_HoSintoBigBoxMasu(IYC, IGG, JJ5, BAI, IGG2, JJ7, KEIDDD, JJ6, JJ4, II, I2, J3, Mojisize)
             End Select
         Else
