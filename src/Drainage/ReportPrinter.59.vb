@@ -268,7 +268,7 @@ Partial Module ReportPrinter
                             GX1 = 5 * BAI
                             GY1 = 5 * BAI
                             Mojisize = 3
-                        Case 2 To 3
+                        Case Else
                             GX1 = 5 * BAI
                             GY1 = 5 * BAI
                             Mojisize = 4
@@ -328,6 +328,9 @@ Partial Module ReportPrinter
                 ttl = "敷高(HL)"
                 ko = 9
             End If
+        Else
+            ttl = "敷高(HL)"
+            ko = 0
         End If
         PrnText(GX1 + 33 * BAI, GY1 + 8 * BAI, 0, ttl, 0, Mojisize, ko)
 
