@@ -156,11 +156,8 @@ Partial Module ReportPrinter
 
             '次ページへ
             Ikosu = 4
-            ' Ikosu is the number of rows the next block needs. If it would pass Igyosu, the page
-            ' is ended before the block starts.
-            If CurrentValue + Ikosu > Igyosu Then
-                Call PRPAGE(1)
-            End If
+            ' The block always starts on a new page, so the current page is ended first.
+            Call PRPAGE(1)
 
             '3番目の浸透量計算式(t1)
             PrintNewPage()
@@ -264,9 +261,7 @@ Partial Module ReportPrinter
 
             End If
 
-            If CurrentValue + Ikosu > Igyosu Then
-                Call PRPAGE(1)
-            End If
+            Call PRPAGE(1)
 
             PrintNewPage()
             ' Starting at −1 puts the first legend line on row 1. The legend is drawn at PageX1+75
@@ -408,12 +403,12 @@ Partial Module ReportPrinter
             Case 2
                 Naiyo(1 + SIKESU + 3, 3) = format2(SMENSEKI, "####0.000")     ' 総S
                 Naiyo(1 + SIKESU + 3, 4) = format2(SQCSS, "##0.000")          ' 計 Qcs
-                Naiyo(1 + SIKESU + 3, 5) = format2(SRCCS, "######0.000")      ' 計 rm
+                Naiyo(1 + SIKESU + 3, 6) = format2(SRCCS, "######0.000")      ' 計 rm
                 ' The infiltration-only area SMENSIN is shown apart from the total SMENSEKI
                 ' because it is the S used in (5) and in (1).
                 Naiyo(1 + SIKESU + 4, 3) = "(浸透施設分S=" & format2(SMENSIN, "####0.000") & ")"
                 Naiyo(1 + SIKESU + 4, 4) = "(Qcs)"
-                Naiyo(1 + SIKESU + 4, 5) = "(rm)"
+                Naiyo(1 + SIKESU + 4, 6) = "(rm)"
             Case 3
                 Naiyo(1 + SIKESU + 3, 3) = format2(SMENSEKI, "####0.000")     ' 総S
                 Naiyo(1 + SIKESU + 3, 4) = format2(SVC1, "#######0.00")       ' 計 Vcr
@@ -592,7 +587,7 @@ Partial Module ReportPrinter
                     ' 20180614 11-1
                     Dim xx As Double = RbBase
                     If Math.Sign(xx) = -1 Then
-                        BestYearText = "-"
+                        BestYearText = ""
                     Else
                         BestYearText = " +"
                     End If
@@ -627,7 +622,7 @@ Partial Module ReportPrinter
             Case 2    ' 20180531 11-1
                 Dim xx As Double = RbBase
                 If Math.Sign(xx) = -1 Then
-                    BestYearText = "-"
+                    BestYearText = ""
                 Else
                     BestYearText = " +"
                 End If
@@ -805,8 +800,8 @@ Loop1:
         CurrentValue = CurrentValue + 2
         If SIMAX > 0 Then
             ttl = Space(4) + "(" + format2(ICNT, "0") + ")" + "調節池単独での調節容量　　   Vi =" + format2(VelocityValues(SIMAX), "##,###,##0.000") + " (m3)"
+            Call PrnTani(PageX1, PageY1 + (CurrentValue * 5), 0, ttl, 0, 4, 0)
         End If
-        Call PrnTani(PageX1, PageY1 + (CurrentValue * 5), 0, ttl, 0, 4, 0)
         '--- 
         ICNT = ICNT + 1
         CurrentValue = CurrentValue + 1
@@ -830,8 +825,8 @@ Loop1:
         CurrentValue = CurrentValue + 2
         If SIMAX > 0 Then
             ttl = Space(8) + "V=Vi-Vc=" + format2(VelocityValues(SIMAX), "##,###,##0.000") + " - " + format2(SVC, "##,###,##0.000") + "=" + format2(SVCS, "##,###,##0.000") + " (m3)"
+            Call PrnTani(PageX1, PageY1 + (CurrentValue * 5), 0, ttl, 0, 4, 0)
         End If
-        Call PrnTani(PageX1, PageY1 + (CurrentValue * 5), 0, ttl, 0, 4, 0)
         ' The rounded figure is added only for volumes of 10,000 m3 or more. SVCSS is printed as
         ' stored, without decimals, under the label stating that values below 100 are rounded.
         If SVCS >= 10000 Then
