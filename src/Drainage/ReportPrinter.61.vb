@@ -205,7 +205,7 @@ Partial Module ReportPrinter
 					GX1 = 5 * BAI
 					GY1 = 5 * BAI
 					Mojisize = 3
-				Case Is <= 3
+				Case Else
 					GX1 = 5 * BAI
 					GY1 = 5 * BAI
 					Mojisize = 4
