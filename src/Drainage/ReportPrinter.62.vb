@@ -168,7 +168,7 @@ Partial Module ReportPrinter
     Public Sub HoSintoIttei(Pict2 As Control, IHONKAN As Integer, BAI As Single, GX1 As Single, GY1 As Single, Mojisize As Single, I1D As Integer)
 
 
-        Dim IZERO As Integer
+        Dim IZERO As Double
         Dim WaterKEIC1 As String
         Dim i As Long
         Dim FF As Integer
