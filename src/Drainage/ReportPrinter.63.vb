@@ -105,7 +105,6 @@ Partial Module ReportPrinter
                     If I1D = IORSU(CurrentRow, ColumnIndex2) + 1 Then
                         Naiyo(1 + J1D, 5) = "φ"
                         Naiyo(1 + J1D, 6) = format2(ENOLD(CurrentRow, ColumnIndex2, I1D, I2D), "#0.000")
-                        Naiyo(1 + J1D, 7) = format2(KEIC1OLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                         Naiyo(1 + J1D, 8) = format2(KEIC2OLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
 
                     Else
@@ -267,8 +266,7 @@ Partial Module ReportPrinter
                     Naiyo(1 + J1D, 7) = "高さDL(m)"
 
 
-                    ' Captions are written only when C1 is present. When KEIC1OLD is 9 or more,
-                    ' the value row shows just width and DL with no coefficient captions.
+                    ' When KEIC1OLD is 9 or more, C1 is left out and C2 moves left to column 8.
                     If KEIC1OLD(CurrentRow, ColumnIndex2, I1D, I2D) < 9 Then
                         Naiyo(1 + J1D, 8) = "流量係数"
                         Naiyo(1 + J1D, 9) = "流量係数"
@@ -278,9 +276,11 @@ Partial Module ReportPrinter
                         Naiyo(1 + J1D, 8) = "ｵﾘﾌｨｽC1 " + format2(KEIC1OLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                         Naiyo(1 + J1D, 9) = "堰C2 " + format2(KEIC2OLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                     Else
+                        Naiyo(1 + J1D, 8) = "流量係数"
                         J1D = J1D + 1
                         Naiyo(1 + J1D, 6) = format2(LBOLD(CurrentRow, ColumnIndex2, I1D, I2D), "#0.000")
                         Naiyo(1 + J1D, 7) = "DL(m) " + format2(DLOLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
+                        Naiyo(1 + J1D, 8) = "堰C2 " + format2(KEIC2OLD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                         MIEXFLG = 1
                     End If
                 Case 2
