@@ -61,9 +61,11 @@ Partial Module ReportPrinter
                     Naiyo(J1D + 1, 8) = "ｵﾘﾌｨｽC1 " + format2(KEIC1MASUD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                     Naiyo(J1D + 1, 9) = "堰C2 " + format2(KEIC2MASUD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                 Else
+                    Naiyo(J1D + 1, 8) = "流量係数"
                     J1D = J1D + 1
                     Naiyo(J1D + 1, 6) = format2(LBMASU(CurrentRow, ColumnIndex2, I1D, I2D), "#0.000")
                     Naiyo(J1D + 1, 7) = "DL(m) " + format2(DLMASU(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
+                    Naiyo(J1D + 1, 8) = "堰C2 " + format2(KEIC2MASUD(CurrentRow, ColumnIndex2, I1D, I2D), "0.000")
                     MIEXFLG = 1
                 End If
 
