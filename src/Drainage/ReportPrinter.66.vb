@@ -1,8 +1,8 @@
 Namespace Drainage
 Partial Module ReportPrinter
     Function GetElapsedMinutes() As Single
-        ' These are fixed month lengths with February always 28. Only the entry for the start
-        ' month is read below.
+        ' These are fixed month lengths with February always 28. The day count below takes the
+        ' start month's length from the calendar for the start year instead.
         IMON(1) = 31
         IMON(2) = 28
         IMON(3) = 31
@@ -54,10 +54,10 @@ Partial Module ReportPrinter
             HIKAZU = IDE - ISHIMOM2 - IDS
         Else
             ' When the months differ, the end date is taken to fall in the month right after the
-            ' start, so only the start month's length from IMON is added. Example: 03/31 23:50 to
+            ' start, so only the start month's length in the start year is added. Example: 03/31 23:50 to
             ' 04/01 00:10 gives minutes 20 with a borrow, hours 0-1-23 = -24 → 0 with a borrow,
             ' days 31-31+1-1 = 0, total 20.
-            HIKAZU = IMON(IMS) - IDS + IDE - ISHIMOM2
+            HIKAZU = Date.DaysInMonth(IYS, IMS) - IDS + IDE - ISHIMOM2
         End If
 
         GTIME = HIKAZU * 24 * 60 + JIKANNO * 60 + MINNO
@@ -114,7 +114,7 @@ Partial Module ReportPrinter
         If IMS = IMER Then
             HIKAZU = IDE - ISHIMOM2 - IDS
         Else
-            HIKAZU = IMON(IMS) - IDS + IDE - ISHIMOM2
+            HIKAZU = Date.DaysInMonth(IYS, IMS) - IDS + IDE - ISHIMOM2
         End If
 
         GTIME = HIKAZU * 24 * 60 + JIKANNO * 60 + MINNO
@@ -225,7 +225,7 @@ Partial Module ReportPrinter
             Naiyo(6, 3) = "X＜7.5"
             Naiyo(6, 4) = "C1=0.79+0.006×(X-6.5)"
             Naiyo(7, 3) = "X＜8.0"
-            Naiyo(7, 4) = "C1=0.796+0.08×(X-7.5)"
+            Naiyo(7, 4) = "C1=0.796+0.008×(X-7.5)"
             Naiyo(8, 3) = "X≧8.0"
             Naiyo(8, 4) = "C1=0.8                "
             Naiyo(9, 3) = ""
@@ -322,10 +322,12 @@ Partial Module ReportPrinter
                     ' The trailing spaces keep the entries close to the same width for the wrap
                     ' check.
                     SSETSU = format2(ISNO, "(#0)") & "ﾛ" & format2(LBD, "0.000") & "*" & format2(DLD, "0.000") & format2(KUGEKID, "(0.000)  ")
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
                 Case 1
                     SSETSU = format2(ISNO, "(#0)") & "ﾛ" & format2(LBD, "0.000") & "*" & format2(DLD, "0.000  ")
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
@@ -337,52 +339,62 @@ Partial Module ReportPrinter
                     Else
                         SSETSU = format2(ISNO, "(#0)") & "o" & format2(LBD, "0.000") & Space(8)
                     End If
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 3
                     SSETSU = format2(ISNO, "(#0)") & "浸透" & Space(10)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 4
                     SSETSU = format2(ISNO, "(#0)") & "ﾎﾟﾝﾌﾟ" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 5
                     SSETSU = format2(ISNO, "(#0)") & "ﾄﾚﾝﾁ " & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 6
                     SSETSU = format2(ISNO, "(#0)") & "池底" & Space(10)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 9
                     SSETSU = format2(ISNO, "(#0)") & "浸透池" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 10
                     SSETSU = format2(ISNO, "(#0)") & "円筒ます" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 11
                     SSETSU = format2(ISNO, "(#0)") & "矩形ます" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 12
                     SSETSU = format2(ISNO, "(#0)") & "大型浸透" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
                 Case 13
 
                     SSETSU = format2(ISNO, "(#0)") & "越流堰" & Space(9)
+                    FileNameKey = SSETSU
                     ttl = ttl & SSETSU
                     Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
@@ -409,6 +421,7 @@ Partial Module ReportPrinter
         Select Case KeModo
             Case 1, 8
                 SSETSU = "  (HHWL)ﾛ" & format2(LBD, "##0.000") & "*" & format2(DLD, "0.000")
+                FileNameKey = SSETSU
                 ttl = ttl & SSETSU
                 Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
             Case 2
@@ -417,11 +430,13 @@ Partial Module ReportPrinter
                 Else
                     SSETSU = "  (HHWL)o" & format2(LBD, "##0.000")
                 End If
+                FileNameKey = SSETSU
                 ttl = ttl & SSETSU
                 Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
             Case 7
                 SSETSU = "  v" & format2(LBD, "##0.000 ") & "1:" & format2(KUGEKID, "##0.000 ")
+                FileNameKey = SSETSU
                 ttl = ttl & SSETSU
                 Call TTLD_SISETSUHED()  'ttlが長すぎたらIIIのカウントアップを処理する
 
