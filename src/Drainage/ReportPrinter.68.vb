@@ -205,7 +205,7 @@ Partial Module ReportPrinter
         If TATEP(2) <= 0 Then TATEP(2) = 1
         DrawTable(PageX1 + 33, 0, 0, Mojisize, 0, 0, False, Nothing)
 
-        CurrentValue = CurrentValue + TATEP(1) + TATEP(2) + _columnOffset
+        CurrentValue = CurrentValue + TATEP(1) + TATEP(2)
 
     End Sub
     ''' <summary>
