@@ -246,7 +246,7 @@ Partial Module ReportPrinter
 		End Select
 		' ReDim without Preserve clears Naiyo. The table needs the data rows plus two more,
 		' because data starts at row 3.
-		If UBound(DrainageState.Naiyo, 1) < HVDANSU + 1 Then ReDim DrainageState.Naiyo(1 + HVDANSU + 1, 20)
+		If UBound(DrainageState.Naiyo, 1) < HVDANSU + 2 Then ReDim DrainageState.Naiyo(1 + HVDANSU + 1, 20)
 
 		Call PRZERO()
 		_pageRow = 0
@@ -313,6 +313,7 @@ Partial Module ReportPrinter
 					_pageRow = 1
 					Call PrintRenderer.PRPAGE(1)
 					GeneralUtilities.PrintNewPage()
+					DrainageState.CurrentValue = 0
 					ITX = 0
 				End If
 
