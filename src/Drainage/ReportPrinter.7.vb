@@ -127,8 +127,8 @@ Partial Module ReportPrinter
         ttl = Space(8) + "ｔｉ:継続時間(" + SST + ")  ｔｉ=" + format2(TkValue, "####0.000")
         PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
         Ikosu = 13
-        If CurrentValue + Ikosu > Igyosu Then PRPAGE(1)
-        ' The If on the line above guards only PRPAGE(1). PrintNewPage runs every time, so section
+        PRPAGE(1)
+        ' The current page is flushed and PrintNewPage runs every time, so section
         ' ウ always starts on a fresh page.
         PrintNewPage()
 
@@ -465,9 +465,9 @@ Partial Module ReportPrinter
         If CurrentValue + Ikosu > Igyosu Then
             PRPAGE(1)
             PrintNewPage()
-            ' -3 plus the +2 below places the heading on row -1, one row higher than the other
+            ' -2 plus the +2 below places the heading on row 0, the same as the other
             ' breaks.
-            CurrentValue = -3
+            CurrentValue = -2
         End If
 
         CurrentValue = CurrentValue + 2
