@@ -146,7 +146,7 @@ Partial Module ReportPrinter
             DrainageState.Itate = 3
             DrainageState.TATEP(1) = 3
             DrainageState.TATEP(2) = DrainageState.SIKESU
-            DrainageState.TATEP(3) = 2
+            DrainageState.TATEP(3) = 3
             DrawTable(PageX1 + 5, 0, 0, DrainageState.Mojisize, 0, 0, False, Nothing)
 
             DrainageState.CurrentValue = DrainageState.CurrentValue + DrainageState.TATEP(1) + DrainageState.TATEP(2) + DrainageState.TATEP(3)
@@ -989,7 +989,7 @@ Partial Module ReportPrinter
                         Select Case DrainageState.SITWINM(i)
                             Case 0
                                 equationText = "(Xの２値のうち２つとも負の値で不適)"
-                                DrainageState.ttl = extraText & lineText
+                                DrainageState.ttl = lineText & equationText
                                 PrnText(PageX1, PageY1 + DrainageState.CurrentValue * 5, 0, DrainageState.ttl, 0, 4, 0)
                             Case 1
                                 equationText = "(Xは1値のみ、または、Xの２値のうち１つは負の値で不適)"
@@ -1128,7 +1128,7 @@ Partial Module ReportPrinter
                             DrainageState.CurrentValue = DrainageState.CurrentValue + 2
                             ' For ExtraCountA 1 and 2, t comes from column 1 of OffsetMatrix and V
                             ' from column 3 of MaxVelocityMatrix, whichever root SIMAXM(i) names.
-                            DrainageState.ttl = Space(5) & "V" & suffix & "が最大となるt" & suffix & "とV" & suffix & "の値は､t" & suffix & "=" & format2(DrainageState.OffsetMatrix(i, 1), "####,##0.0") & DrainageState.SST & "､V" & suffix & "=" & format2(DrainageState.MaxVelocityMatrix(i, 3), "##,###,##0." & format2(3, "0")) & " (m3)である。"
+                            DrainageState.ttl = Space(5) & "V" & suffix & "が最大となるt" & suffix & "とV" & suffix & "の値は､t" & suffix & "=" & format2(DrainageState.OffsetMatrix(i, 1), "####,##0.0") & DrainageState.SST & "､V" & suffix & "=" & format2(DrainageState.MaxVelocityMatrix(i, 3), "##,###,##0.000") & " (m3)である。"
                             PrnTani(PageX1, PageY1 + DrainageState.CurrentValue * 5, 0, DrainageState.ttl, 0, 4, 0)
                         End If
                 End Select
