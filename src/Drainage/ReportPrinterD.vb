@@ -542,9 +542,9 @@ Partial Module ReportPrinter
 			Else
 				IROW = 43
 
-				' IROW is Integer, so IROW + 2*BAI is rounded back to a whole row. With BAI=1 it
-				' is 45, the same row as the filled-in template heading.
-				IROW = IROW + 2 * BAI
+				' IROW advances by whole rows, so it is 45, the same row as the filled-in template
+				' heading.
+				IROW = IROW + 2
 				ttl = " 正方形ます(W=L)"
 				PrnTani(GX1 - 3 * BAI, GY1 + IROW * BAI, 0, ttl, 0, Mojisize, 0)
 
