@@ -102,9 +102,9 @@ Partial Module ReportPrinter
                                         IXPCH = IHTSTP
                                         YSTP = IHSTP
                                         g = HSTP
-                                        ' kk here still holds the last value left by the row-2
-                                        ' pass, so the row-3 start point in side-weir mode is
-                                        ' placed from that value.
+                                        ' The row-3 start point in side-weir mode is placed
+                                        ' from the first water-height value.
+                                        kk = -(WaterHeight(CurrentRow, ColumnIndex2, 1) - IHMIN)
                                         If g > 0 Then GY1 = YSTP * kk / g + IYSU
                                     Else
                                         GX1 = PzX1Values(3)
@@ -147,7 +147,7 @@ Partial Module ReportPrinter
                                     IXPCH = IHTSTP
                                     YSTP = IHSTP
                                     g = HSTP
-                                    kk = -(PhValues(1, ICT) - IHMIN)
+                                    kk = -(KASENSUII(CurrentRow, ColumnIndex2, 1) - IHMIN)
                                     If g > 0 Then GY1 = YSTP * kk / g + IYSU
                                     g1 = LineWidths(1)
                                     g2 = ISTYLE(1)
@@ -308,6 +308,8 @@ Partial Module ReportPrinter
         ' I1 to I2.
         While If(loopCheck, i1w <= s2, i1w >= s2)
             g_I1 = g_I1 + 1
+            ' Stops after 10000 ticks, so a zero or tiny step cannot loop forever.
+            If g_I1 > 10000 Then Exit While
             ' Every tenth tick is drawn twice as long and labelled.
             If g_I1 Mod 10 = 0 Then
                 p4 = 2
@@ -484,7 +486,7 @@ endsub:
                 ' The line count is rounded up the same way as Int(x + 0.99). Continuation lines
                 ' use the I2 indent, and each printed line moves down 5 units.
                 Select Case Int(LenMbcs(JJ4) / 2 / ij1 + 0.99)
-                    Case 2
+                    Case 1, 2
                         CurrentValue = CurrentValue + 1
                         ttl = Space(I1) & Mid(JJ4, 1, ij1)
                         PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
@@ -500,6 +502,19 @@ endsub:
                         PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
                         CurrentValue = CurrentValue + 1
                         ttl = Space(I2) & Mid(JJ4, ij1 * 2 + 1, Len(JJ4))
+                        PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                    Case Else
+                        Dim nLines As Integer = Int(LenMbcs(JJ4) / 2 / ij1 + 0.99)
+                        CurrentValue = CurrentValue + 1
+                        ttl = Space(I1) & Mid(JJ4, 1, ij1)
+                        PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                        For m As Integer = 1 To nLines - 2
+                            CurrentValue = CurrentValue + 1
+                            ttl = Space(I2) & Mid(JJ4, ij1 * m + 1, ij1)
+                            PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
+                        Next m
+                        CurrentValue = CurrentValue + 1
+                        ttl = Space(I2) & Mid(JJ4, ij1 * (nLines - 1) + 1, Len(JJ4))
                         PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
                 End Select
             Case Else
@@ -525,10 +540,10 @@ endsub:
         FillTableHeader()
         yoko = 0
         IyokoS = 1
-        For I = 1 To SIEND
-            ' A block is flushed on the last entry or when the next row would pass the page's line
+        For I = 1 To SIEND + 1
+            ' A block is flushed after the last entry or when the next row would pass the page's line
             ' limit Igyosu.
-            If I = SIEND Or i3 + CurrentValue + 4 >= Igyosu Then
+            If I = SIEND + 1 Or i3 + CurrentValue + 4 >= Igyosu Then
                 yoko = yoko + 1
                 If yoko = 2 Then
                     ' Computed once, on the second block: how many block widths plus a 10-unit gap
@@ -555,6 +570,7 @@ endsub:
                 PRZERO()
                 FillTableHeader()
             End If
+            If I > SIEND Then Exit For
             D1 = STPCH / SKTAN * I
             ' A zero volume puts no text into the cells of its row.
             If SVVS(I) <> 0 Then
