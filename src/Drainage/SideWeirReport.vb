@@ -884,12 +884,12 @@ Namespace Drainage
                         RIGHT1 = RIGHT1 + 1
                         Naiyo(1 + IPTR + 2, RIGHT1) = format2(ColumnIndex, "#0")
                         RIGHT1 = RIGHT1 + 1
-                        Naiyo(1 + IPTR + 2, RIGHT1) = format2(HeadStages(CurrentRow, ColumnIndex2, 1, 1, ColumnIndex), "##0.000")
+                        Naiyo(1 + IPTR + 2, RIGHT1) = format2(HeadStages(CurrentRow, ColumnIndex2, 1, RowIndex, ColumnIndex), "##0.000")
                         RIGHT1 = RIGHT1 + 1
-                        Naiyo(1 + IPTR + 2, RIGHT1) = format2(BasinBase(CurrentRow, ColumnIndex2, 1, 1, ColumnIndex), "##0.000")
+                        Naiyo(1 + IPTR + 2, RIGHT1) = format2(BasinBase(CurrentRow, ColumnIndex2, 1, RowIndex, ColumnIndex), "##0.000")
                         If McCodeMatrix(CurrentRow, ColumnIndex2, 1) = 3 Then
                             RIGHT1 = RIGHT1 + 1
-                            Naiyo(1 + IPTR + 2, RIGHT1) = format2(SideStage(CurrentRow, ColumnIndex2, 1, 1, ColumnIndex), "##0.000")
+                            Naiyo(1 + IPTR + 2, RIGHT1) = format2(SideStage(CurrentRow, ColumnIndex2, 1, RowIndex, ColumnIndex), "##0.000")
                         End If
                     Next
                     If (RowIndex = CountM(CurrentRow, ColumnIndex2, 1)) Or ((CurrentValue + IPTR + 3) >= Int((Igyosu * 4) / Mojisize)) Then
@@ -920,7 +920,7 @@ Namespace Drainage
                         SetSectionHeaders(RIGHT1, WALL)
                     End If
                 Next
-                CurrentValue = CurrentValue + (ParameterSetCount * KOKAN) / 4
+                CurrentValue = CurrentValue + (ParameterSetCount * Mojisize) / 4
             End If
             Ikosu = 12
             If (CurrentValue + Ikosu) > Igyosu Then
