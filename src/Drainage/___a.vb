@@ -703,7 +703,7 @@ Partial Module DrainageState
     End Sub
 
 	'ADDFN に含まれる ADDSANM が存在しない場合は加える
-	Public Sub Add_Kakucyousi(ByVal ADDFN As String, ByVal ADDSANM As String)
+	Public Sub Add_Kakucyousi(ByRef ADDFN As String, ByVal ADDSANM As String)
 		Dim i As Integer
 		Dim TORE As Integer
 
@@ -718,7 +718,7 @@ Partial Module DrainageState
 				' A dot within the last 5 characters is taken as the start of an extension and cut
 				' off. For example, "data.txt" with "csv" becomes "data.csv", and "data" becomes
 				' "data.csv".
-				For TORE = 1 To 5
+				For TORE = 1 To System.Math.Min(5, Len(ADDFN))
 					If Mid(ADDFN, Len(ADDFN) - TORE + 1, 1) = "." Then
 						i = Len(ADDFN) - TORE + 1 '拡張子を除去
 						Exit For
