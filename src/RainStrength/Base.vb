@@ -374,7 +374,7 @@ Public Class Base
     ''' 計画書き込み
     ''' </summary>
     Private Sub kfilewrite_rit()
-        SDIR = ""
+        RDIR = ""
         ' Here the folder and name are split with Path, not DirD2.
         RDIR = Path.GetDirectoryName(FilePath)
         RNAME = Path.GetFileName(FilePath)
