@@ -212,6 +212,7 @@ Public Class PrintData
         Dim g As Graphics = Graphics.FromImage(Img) 'クリップボードコピー(拡大)
         g.Clear(Color.White)
         ExecPrintInClipBoard(g, Magnification)
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' プリンタへ印刷を行う
@@ -271,6 +272,7 @@ Public Class PrintData
                 g.DrawPolygon(p.Pen, p.Points)
             End If
         Next
+        dstFmt.Dispose()
 
     End Sub
 
@@ -324,6 +326,7 @@ Public Class PrintData
                 g.DrawPolygon(p.Pen, p.GetPoint(Magnification))
             End If
         Next
+        dstFmt.Dispose()
     End Sub
 
     ''' <summary>
