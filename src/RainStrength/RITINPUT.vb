@@ -244,9 +244,9 @@ Public Class RitInput
                     T = Mid(S, 1, 1)
                     L1YEAR = Mid(S, 2, 2)
                     L1N = Val(L1YEAR.Trim)
-                    If L1N < 10 And Len(L1YEAR) = 1 Then
-                        L1YEAR = Mid(S, J + 1, 1)
-                        S = Mid(S, 1, 1) & "0" & L1YEAR & L4 & "." & L3
+                    If L1N < 10 And J = 3 Then
+                        L1YEAR = Mid(S, J - 1, 1)
+                        S = Mid(S, 1, 1) & "0" & L1YEAR & "." & L4 & "." & L3
                     End If
                     If System.Text.RegularExpressions.Regex.IsMatch(T, "(" & noeras & ")") Then
                         Select Case L1N
@@ -1707,9 +1707,9 @@ NMDNEXT_EXIT:
         End If
     End Sub
 
-    Private Sub EDmnuMD1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EditMenu1.Click
+    Private Sub EDmnuMD1_Click(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles EditMenu1.ItemClicked
         EDMENUNO = 0
-        Dim i As Integer = DirectCast(sender, ContextMenuStrip).Items.IndexOf(DirectCast(sender, ToolStripItem))
+        Dim i As Integer = DirectCast(sender, ContextMenuStrip).Items.IndexOf(e.ClickedItem)
         Select Case i
             Case 1 To 3
                 EDMENUNO = i
