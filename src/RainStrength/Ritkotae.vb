@@ -697,9 +697,9 @@ Public Class Ritkotae
         Picture3.Visible = False
         Label2.Visible = True
         RainfallTable.Visible = True
-        ProbabilityTable.Visible = True
-        Picture1.Visible = True
-        LblRainfallIntensityResult.Visible = True
+        ProbabilityTable.Visible = (DrainageState.IKEIN >= 2)
+        Picture1.Visible = (DrainageState.IKEIN >= 2)
+        LblRainfallIntensityResult.Visible = (DrainageState.IKEIN >= 2)
         Refresh()
         Command2.Enabled = True
         Command3.Enabled = True
