@@ -49,20 +49,18 @@ Namespace Drainage
                 ' uses >=, while the later tests use >.
                 Ikosu = 4 + IFCARV(CurrentRow, ColumnIndex2)
 
-                If CurrentValue + Ikosu >= Igyosu Then
-                    PRPAGE(1)
-                End If
+                PRPAGE(1)
                 PrintNewPage()
 
                 ' Starts at -1 so the first increment lands on row 0. Text rows are 5 units apart
                 ' (PageY1 + CurrentValue * 5).
                 CurrentValue = -1
                 ' The pond title appears only when there is more than one stage. "(最終池)" is added
-                ' when CaseIndex equals MIKEDAN.
+                ' when CurrentRow equals MIKEDAN.
                 If MIKEDAN > 1 Then
                     CurrentValue = CurrentValue + 1
                     ttl = VB.Space(8) & Microsoft.VisualBasic.Format(CStr(CurrentRow), "#0") & "段目" & BANGOS(ColumnIndex2) & "(" & HydroMinMatrix(CurrentRow, ColumnIndex2) & ")"
-                    If MIKEDAN > 1 And CaseIndex = MIKEDAN Then
+                    If MIKEDAN > 1 And CurrentRow = MIKEDAN Then
                         ttl = ttl & "(最終池)"
                     End If
                     PrnText(PageX1 + _columnOffset, PageY1 + CurrentValue * 5, 0, ttl, 0, 3, 0)
@@ -365,9 +363,7 @@ Namespace Drainage
                         End If
                         ' Six rows are reserved for each formula block.
                         Ikosu = 6
-                        If CurrentValue + Ikosu > Igyosu Then
-                            PRPAGE(1)
-                        End If
+                        PRPAGE(1)
                         PrintNewPage()
                         CurrentValue = -1
                         If MIKEDAN > 1 And IDCNTD < MIKEDAN Or MIKEDAN = 1 Then
@@ -390,10 +386,7 @@ Namespace Drainage
                     Else
                         Ikosu = 4
                     End If
-                    If CurrentValue + Ikosu > Igyosu Then
-                        PRPAGE(1)
-
-                    End If
+                    PRPAGE(1)
                     PrintNewPage()
                     CurrentValue = -1
                     If ElapsedHours(CurrentRow, ColumnIndex2) >= 48.0# Then
@@ -436,9 +429,7 @@ Namespace Drainage
                     End If
                 End If
                 Ikosu = 4
-                If CurrentValue + Ikosu > Igyosu Then
-                    PRPAGE(1)
-                End If
+                PRPAGE(1)
                 PrintNewPage()
                 CurrentValue = -1
             Else
