@@ -216,7 +216,7 @@ Partial Module ReportPrinter
                 End If
             End If
             ' RIDMY is only refreshed for type 1, which is the only case that prints it.
-            If IRYUSAPORO = 1 Then RIDMY = Int(RDY3 * ArrivalTimes(CurrentRow, ColumnIndex2) / 60 * 1000 + 0.5) / 1000
+            If IRYUSAPORO = 1 Then RIDMY = Int(RDY3 * RPCH(CurrentRow, ColumnIndex2) / 60 * 1000 + 0.5) / 1000
             Select Case IRYUSAPORO
                 Case 0
                     Naiyo(1 + IPTR + 5, 1) = format2(ID, "#,##0")
