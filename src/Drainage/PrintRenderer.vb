@@ -957,7 +957,8 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         Dim ypos2 As Single
 
 
-        g1 = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
+        Dim measureBitmap As New Bitmap(NowPictureBox.Width, NowPictureBox.Height)
+        g1 = Graphics.FromImage(measureBitmap)
 
         g1.PageUnit = GraphicsUnit.Millimeter
 
@@ -1128,6 +1129,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         YYY1 = ypos0 + RP * 0.7
 
         g1.Dispose()
+        measureBitmap.Dispose()
 
     End Sub
 
@@ -1184,7 +1186,8 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         End If
 
 
-        g1 = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
+        Dim measureBitmap As New Bitmap(NowPictureBox.Width, NowPictureBox.Height)
+        g1 = Graphics.FromImage(measureBitmap)
         g1.PageUnit = GraphicsUnit.Millimeter
 
         h0 = g1.MeasureOnPage("=", NowPictureBox.Font).Height
@@ -1331,6 +1334,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         XXX1 = w10 + 1    '計算対象の次の座標をあらかじめセット
 
         g1.Dispose()
+        measureBitmap.Dispose()
 
     End Sub
 
@@ -1443,7 +1447,8 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         Dim rootX2 As Single
         Dim rootY2 As Single
 
-        g1 = Graphics.FromImage(New Bitmap(NowPictureBox.Width, NowPictureBox.Height))
+        Dim measureBitmap As New Bitmap(NowPictureBox.Width, NowPictureBox.Height)
+        g1 = Graphics.FromImage(measureBitmap)
         NowPictureBox.Font = New Font(NowPictureBox.Font.FontFamily, Pointfmm(H))
         g1.PageUnit = GraphicsUnit.Millimeter
 
@@ -1651,6 +1656,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         End If
 
         g1.Dispose()
+        measureBitmap.Dispose()
 
     End Sub
 
