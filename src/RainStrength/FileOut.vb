@@ -115,7 +115,7 @@ Public Class fileout
     ''' </summary>
     Public Sub RitWrite() ' 降雨強度式書き込み
 
-        SDIR = ""
+        RDIR = ""
         ' Only the file's own extension becomes "rid", so "C:\a.b\c.dat" becomes "C:\a.b\c.rid".
         FilePath = Path.ChangeExtension(FilePath, "rid")
         RNAME = FilePath
