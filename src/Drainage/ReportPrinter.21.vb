@@ -242,9 +242,9 @@ Partial Module ReportPrinter
                     '実績日時　欄
                     If IMIEKENR = 1 Then
                         If IndexFive > 0 Then
-                            ' This equals IndexFive * (ColumnIndex - 1). With IndexFive 2, step 1
-                            ' maps to 0 and prints no date, and step 4 maps to 6.
-                            IndexSix = IndexFive * ColumnIndex - IndexFive
+                            ' This equals IndexFive * (ColumnIndex - 1) + 1. With IndexFive 2, step 1
+                            ' maps to record 1, and step 4 maps to 7.
+                            IndexSix = IndexFive * ColumnIndex - IndexFive + 1
                         Else
                             IndexSix = ColumnIndex
                         End If
