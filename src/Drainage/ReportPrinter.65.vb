@@ -190,8 +190,7 @@ Partial Module ReportPrinter
                 If GX1 = 0 Then
 
                     ' In the input-items view the origin and text size come from BAI. BAI 1.5
-                    ' gives GX1 = GY1 = 7.5 and Mojisize 3. A BAI above 3 matches no case, so GX1
-                    ' stays 0 and the caller's Mojisize is kept.
+                    ' gives GX1 = GY1 = 7.5 and Mojisize 3. A BAI above 3 takes the last case.
                     Select Case BAI
                         Case Is <= 1
                             GX1 = 5 * BAI
@@ -201,7 +200,7 @@ Partial Module ReportPrinter
                             GX1 = 5 * BAI
                             GY1 = 5 * BAI
                             Mojisize = 3
-                        Case Is <= 3
+                        Case Else
                             GX1 = 5 * BAI
                             GY1 = 5 * BAI
                             Mojisize = 4
