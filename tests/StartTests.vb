@@ -97,6 +97,28 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub OneDigitEraYearIsPaddedAndFilledOn()
+        Dim Dates() As String = Nothing, Accepted As Boolean
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen)
+                      Dim Input = DirectCast(Screen, RitInput)
+                      IREKI = 1 : IJKN = 1 : III1 = 1
+                      NENS(1, 1) = "H5.4.1"
+                      Accepted = Input.NMDseiri(1)
+                      Input.NMDnext()
+                      Dates = {NENS(1, 1), NENS(1, 2)}
+                      IREKI = 2
+                      Input.Command20.PerformClick()
+                  End Sub)
+        End Using
+        Assert.True(Accepted)
+        Assert.Equal({"H05.04.01", "H06.04.01"}, Dates)
+    End Sub
+
+    <Fact>
     Public Sub SaveKeepsTheCapitalsOfTheChosenPath()
         Dim Folder = IO.Path.Combine(IO.Path.GetTempPath(), "Data2")
         Dim Saved = IO.Path.Combine(Folder, "Site.rid")
