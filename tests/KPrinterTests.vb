@@ -49,6 +49,29 @@ Public Class KPrinterTests
     End Sub
 
     <Fact>
+    Public Sub OneDurationKeepsTheFormulaTableHiddenAfterAGraph()
+        Dim Sjis = System.Text.Encoding.GetEncoding("shift_jis")
+        Dim Lines = IO.File.ReadAllLines(CopyOfData(), Sjis)
+        Dim One = IO.Path.Combine(IO.Path.GetTempPath(), "oneduration.rid")
+        IO.File.WriteAllLines(One, {Lines(0), Lines(1), "1,15", Lines(3)}.Concat(Lines.Skip(6).Take(15)).Append(Lines.Last()), Sjis)
+        Dim Shown As Boolean = True
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(One)
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(f) Back(f, DirectCast(f, RitInput).Command21, DirectCast(f, RitInput).Command20),
+                  Sub(f)
+                      Dim Results = DirectCast(f, Ritkotae)
+                      Results.Command2.PerformClick()
+                      Results.BtnNumericDisplay.PerformClick()
+                      Shown = Results.ProbabilityTable.Visible
+                      Results.Command20.PerformClick()
+                  End Sub)
+        End Using
+        Assert.False(Shown)
+    End Sub
+
+    <Fact>
     Public Sub PdfButtonReportsTheMissingWriter()
         Dim Seen As New List(Of String)
         WithReport("talbot3x15.rid", Sub(Settings)
