@@ -603,7 +603,7 @@ Partial Module ReportPrinter
 
                 ' CellFlags falls with index. This finds the pair bracketing RYO and interpolates
                 ' CellUnits linearly. For example, flags 50/40, units 0/0.25 and RYO 45 give HOKAN
-                ' = 0.125. If no pair brackets RYO, HOKAN keeps the previous point's value.
+                ' = 0.125. If no pair brackets RYO, no circle is drawn.
                 For _columnIndex = 2 To 35
                     If RYO <= DrainageState.CellFlags(_columnIndex - 1) And RYO >= DrainageState.CellFlags(_columnIndex) Then
                         If (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex)) <> 0 Then
@@ -617,7 +617,7 @@ Partial Module ReportPrinter
                     WORK3 = 0
                 Next
 
-                WORK3 = CSng(Y2 - (HOKAN - PXdmy) / 0.1 * GRAFYO * PYdmy)
+                If WORK3 <> 0 Then WORK3 = CSng(Y2 - (HOKAN - PXdmy) / 0.1 * GRAFYO * PYdmy)
 
                 DrainageState.ID1R = 1.0#
                 ' A zero position skips the circle. Observed points are always drawn in ICOLR(4).
@@ -671,6 +671,7 @@ Partial Module ReportPrinter
 			X = CInt(DrainageState.GX1 + 200) : Y = CInt(DrainageState.GY1 - 50 - 20)
 			pt1 = New System.Drawing.Point(CInt(TwipsToPixelsX(X)), CInt(TwipsToPixelsY(Y)))
 			g.DrawString(PrintRenderer.format2(DrainageState.RADMY, "0.000"), fnt, Brushes.Black, pt1)
+			penNew.Dispose()
 			penNew = New Pen(Color.Black, DrainageState.LineWidths2(3))
 			pt2 = New System.Drawing.Point(CInt(TwipsToPixelsX(DrainageState.GX1 + 70)), CInt(TwipsToPixelsY(DrainageState.GY1 + 95)))
 			' The fraction bar runs from GX1+70 to GX1+ID1R twips. ID1R is shared and is also set
@@ -691,6 +692,7 @@ Partial Module ReportPrinter
             DrainageState.xprint(Pict, ("t%M" & DrainageState.RNDMYS & "%N" & DrainageState.FileNameKey & PrintRenderer.format2(DrainageState.RBDMY1, "0.000")).Replace(Space(1), String.Empty), g, _
 CInt(TwipsToPixelsX(X)), CInt(TwipsToPixelsY(Y)), FontScale, fnt)
 		End If
+		penNew.Dispose() : fnt.Dispose()
 	End Sub
 
 End Module
