@@ -48,16 +48,23 @@ Public Class KPrinterTests
         Assert.True(Fewer < AllPages, Fewer & " of " & AllPages)
     End Sub
 
-    <Fact>
-    Public Sub OneDurationKeepsTheFormulaTableHiddenAfterAGraph()
+    ''' <summary>
+    ''' A copy of the test file with its first duration (10 min) alone.
+    ''' </summary>
+    Private Shared Function OneDurationData() As String
         Dim Sjis = System.Text.Encoding.GetEncoding("shift_jis")
         Dim Lines = IO.File.ReadAllLines(CopyOfData(), Sjis)
         Dim One = IO.Path.Combine(IO.Path.GetTempPath(), "oneduration.rid")
         IO.File.WriteAllLines(One, {Lines(0), Lines(1), "1,15", Lines(3)}.Concat(Lines.Skip(6).Take(15)).Append(Lines.Last()), Sjis)
+        Return One
+    End Function
+
+    <Fact>
+    Public Sub OneDurationKeepsTheFormulaTableHiddenAfterAGraph()
         Dim Shown As Boolean = True
         Using Menu As New RitMenu()
             Menu.Show()
-            Menu.OpenData(One)
+            Menu.OpenData(OneDurationData())
             Drive(Sub() Menu.CommandInput.PerformClick(),
                   Sub(f) Back(f, DirectCast(f, RitInput).Command21, DirectCast(f, RitInput).Command20),
                   Sub(f)
@@ -69,6 +76,41 @@ Public Class KPrinterTests
                   End Sub)
         End Using
         Assert.False(Shown)
+    End Sub
+
+    ''' <summary>
+    ''' The texts drawn on a page of the report.
+    ''' </summary>
+    Private Shared Function PageTexts(Index As Integer) As List(Of String)
+        Dim Items = DirectCast(GetType(PrintData).GetField("StrDataList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
+        Return Items.Cast(Of Object).Select(Function(i) CStr(i.GetType().GetField("Text").GetValue(i))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub CoverOfOneDurationEndsWithTheSiteName()
+        Dim Cover As List(Of String) = Nothing
+        WithReport(OneDurationData(), Sub(Settings)
+                                      End Sub,
+                   Sub(Report) Cover = PageTexts(0))
+        Assert.Contains("three durations", Cover)
+        Assert.Single(Cover, "【プリントアウト内容】")
+    End Sub
+
+    <Fact>
+    Public Sub LastSectionLeavesNoBlankPage()
+        Dim Counts As New List(Of Integer)
+        ' Every section after Last is switched off: the raw data, the sorted data, the tables, then
+        ' the graphs are last.
+        For Each Last In {2, 3, 5, 6}
+            WithReport("talbot3x15.rid", Sub(Settings)
+                                             For Each Section In {Settings.Option14_2, Settings.Option14_3, Settings.Option14_4, Settings.Option14_5, Settings.Option14_6, Settings.Option14_7, Settings.Option14_8}.Skip(Last - 2)
+                                                 Section.Checked = True
+                                             Next
+                                         End Sub,
+                       Sub(Report) Counts.Add(PrintPages.Count))
+        Next
+        ' Cover and raw data; then sorted data; then Thomas-Hazen and the tables; then three graphs.
+        Assert.Equal({2, 3, 5, 8}, Counts)
     End Sub
 
     <Fact>
