@@ -8,7 +8,7 @@ Public Class FileOutTests
     ''' </summary>
     Private Shared Function InputData() As String()
         Return Enumerable.Range(1, IKEIN).SelectMany(Function(r) Enumerable.Range(1, INENR).
-            SelectMany(Function(c) {NENS(r, c), CStr(URYOS(r, c))}).Prepend(CStr(CategoryIndex(r)))).ToArray()
+            SelectMany(Function(c) {NENS(r, c), CStr(URYOS(r, c))}).Prepend(CStr(Durations(r)))).ToArray()
     End Function
 
     <Fact>

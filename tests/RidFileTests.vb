@@ -12,7 +12,7 @@ Public Class RidFileTests
         RitZeronull()
         CalcPhase = 5 : ISIKIR = 4 : IGBLS = 1 : GroupSetting2 = 15 : IPURAS = 2
         IKEIN = 2 : INENR = 2 : IREKI = 2 : ITANI = 1
-        CategoryIndex(1) = 10 : CategoryIndex(2) = 60
+        Durations(1) = 10 : Durations(2) = 60
         NENS(1, 1) = "2001.06.01" : URYOS(1, 1) = 12.5 : NENS(1, 2) = "2002.07.02" : URYOS(1, 2) = 20
         NENS(2, 1) = "2001.06.01" : URYOS(2, 1) = 30 : NENS(2, 2) = "2002.07.02" : URYOS(2, 2) = 41.5
         RTITOL = "題名" : RYNAME = "件名"
@@ -28,7 +28,7 @@ Public Class RidFileTests
             Assert.Equal("件名", Name.Text)
         End Using
         Assert.Equal({5, 4, 2, 2, 2, 1}, {CalcPhase, ISIKIR, IKEIN, INENR, IREKI, ITANI})
-        Assert.Equal(60, CategoryIndex(2))
+        Assert.Equal(60, Durations(2))
         Assert.Equal("2002.07.02", NENS(2, 2))
         Assert.Equal(12.5!, URYOS(1, 1))
         Assert.Equal(41.5!, URYOS(2, 2))

@@ -219,7 +219,7 @@ Partial Module DrainageState
     Public ICOLORR As Integer = 0
     Public NENS(31, 201) As String
     Public URYOS(31, 201) As Single
-    Public CategoryIndex(31) As Integer
+    Public Durations(31) As Integer
 
     Public SSHORIKUN(21) As String
     Public SCAM1(21) As Double

@@ -262,7 +262,7 @@ Namespace Drainage
             ' with NENS and URYOS alternating cell by cell, row by row.
             For Idx As Integer = 1 To IKEIN
                 If Lines.Count > LinesIdx Then
-                    CategoryIndex(Idx) = Lines(LinesIdx).Val : LinesIdx += 1
+                    Durations(Idx) = Lines(LinesIdx).Val : LinesIdx += 1
                 End If
             Next
             For RowIndex = 1 To IKEIN
@@ -325,7 +325,7 @@ Namespace Drainage
             GeneralUtilities.SaveData(SW, CalcPhase, ISIKIR, IGBLS, GroupSetting2, IPURAS)
             GeneralUtilities.SaveData(SW, IKEIN, INENR)
             For Idx As Integer = 1 To IKEIN
-                GeneralUtilities.SaveData(SW, CategoryIndex(Idx))
+                GeneralUtilities.SaveData(SW, Durations(Idx))
             Next
             For RowIndex = 1 To IKEIN
                 For ColumnIndex = 1 To INENR

@@ -294,32 +294,32 @@ Partial Module DrainageState
 
                             Case 1
 
-                                If CategoryIndex(RowIndex) <> 0 Then _
-                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable1(RowIndex, ColumnIndex) * TANI / CategoryIndex(RowIndex)
+                                If Durations(RowIndex) <> 0 Then _
+                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable1(RowIndex, ColumnIndex) * TANI / Durations(RowIndex)
 
 
                             Case 2
 
-                                If CategoryIndex(RowIndex) <> 0 Then _
-                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable2(RowIndex, ColumnIndex) * TANI / CategoryIndex(RowIndex)
+                                If Durations(RowIndex) <> 0 Then _
+                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable2(RowIndex, ColumnIndex) * TANI / Durations(RowIndex)
 
 
                             Case 3
 
-                                If CategoryIndex(RowIndex) <> 0 Then _
-                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable3(RowIndex, ColumnIndex) * TANI / CategoryIndex(RowIndex)
+                                If Durations(RowIndex) <> 0 Then _
+                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable3(RowIndex, ColumnIndex) * TANI / Durations(RowIndex)
 
 
                             Case 4
 
-                                If CategoryIndex(RowIndex) <> 0 Then _
-                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable4(RowIndex, ColumnIndex) * TANI / CategoryIndex(RowIndex)
+                                If Durations(RowIndex) <> 0 Then _
+                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable4(RowIndex, ColumnIndex) * TANI / Durations(RowIndex)
 
 
                             Case 5
 
-                                If CategoryIndex(RowIndex) <> 0 Then _
-                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable5(RowIndex, ColumnIndex) * TANI / CategoryIndex(RowIndex)
+                                If Durations(RowIndex) <> 0 Then _
+                                    CubeValues(CaseIndex, RowIndex, ColumnIndex) = EstimateTable5(RowIndex, ColumnIndex) * TANI / Durations(RowIndex)
 
                         End Select
 
@@ -407,8 +407,8 @@ Partial Module DrainageState
 
                                     End If
 
-                                    If CategoryIndex(ColumnIndex) > 0 Then _
-                                        LogY = Math.Log(CategoryIndex(ColumnIndex)) / Math.Log(10)
+                                    If Durations(ColumnIndex) > 0 Then _
+                                        LogY = Math.Log(Durations(ColumnIndex)) / Math.Log(10)
 
 
                                     SumX = SumX + LogX
@@ -420,7 +420,7 @@ Partial Module DrainageState
                                 Case Else
 
                                     LogX = CubeValues(IndexFour, ColumnIndex, CaseIndex) * CubeValues(IndexFour, ColumnIndex, CaseIndex)
-                                    LogY = CategoryIndex(ColumnIndex) ^ QuantityBuffer(RowIndex)
+                                    LogY = Durations(ColumnIndex) ^ QuantityBuffer(RowIndex)
                                     SumX = SumX + CubeValues(IndexFour, ColumnIndex, CaseIndex)
                                     SumSquaredX = SumSquaredX + LogX
                                     SumSquaredXY = SumSquaredXY + LogX * LogY
@@ -513,25 +513,25 @@ Partial Module DrainageState
                                 Case 1
 
                                     EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) /
-                                                                (CategoryIndex(ColumnIndex) ^ ExponentWeights(IndexFour, CaseIndex, RowIndex) +
+                                                                (Durations(ColumnIndex) ^ ExponentWeights(IndexFour, CaseIndex, RowIndex) +
                                                                  ResponseOffset(IndexFour, CaseIndex, RowIndex))
 
 
                                 Case 2
 
                                     EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) /
-                                                                (CategoryIndex(ColumnIndex) ^ 0.5 + ResponseOffset(IndexFour, CaseIndex, RowIndex))
+                                                                (Durations(ColumnIndex) ^ 0.5 + ResponseOffset(IndexFour, CaseIndex, RowIndex))
 
 
                                 Case 3
 
 
-                                    EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) / (CategoryIndex(ColumnIndex) ^ ExponentWeights(IndexFour, CaseIndex, RowIndex))
+                                    EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) / (Durations(ColumnIndex) ^ ExponentWeights(IndexFour, CaseIndex, RowIndex))
 
 
                                 Case 4
 
-                                    EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) / (CategoryIndex(ColumnIndex) + ResponseOffset(IndexFour, CaseIndex, RowIndex))
+                                    EstimatedValues(IndexFour, CaseIndex, ColumnIndex, RowIndex) = ResponseScale(IndexFour, CaseIndex, RowIndex) / (Durations(ColumnIndex) + ResponseOffset(IndexFour, CaseIndex, RowIndex))
 
                             End Select
 

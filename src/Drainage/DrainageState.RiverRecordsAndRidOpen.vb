@@ -338,7 +338,7 @@ Idolabel270:
         ' IKEIN category indices, then IKEIN x INENR pairs of year text and rainfall, row by row.
         For ColumnIndex = 1 To IKEIN
             If Lines.Count > LinesIdx Then
-                CategoryIndex(ColumnIndex) = CInt(Lines.Item(LinesIdx).Val)
+                Durations(ColumnIndex) = CInt(Lines.Item(LinesIdx).Val)
                 LinesIdx += 1
             End If
         Next ColumnIndex
@@ -400,7 +400,7 @@ Label2:
         ' Only the first 30 rows and 200 columns are reset. ColumnIndex and RowIndex are
         ' module-wide, so this leaves them at 201 and 31 for any caller using them.
         For ColumnIndex = 1 To 30
-            CategoryIndex(ColumnIndex) = 0
+            Durations(ColumnIndex) = 0
         Next ColumnIndex
         For RowIndex = 1 To 30
             For ColumnIndex = 1 To 200

@@ -50,14 +50,14 @@ Partial Module ReportPrinter
         If IPICPRN = 1 Then
             Dim p As New Point(Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsX(x1), Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsToPixelsY(y1))
             Dim Draw_Font As New Font(Pict1.Font.FontFamily, 16) 'フォントの作成
-            g.DrawString("超過確率図(" & CategoryIndex(ColumnIndex) & ITANIS & ")", Draw_Font, Brushes.Black, p)
+            g.DrawString("超過確率図(" & Durations(ColumnIndex) & ITANIS & ")", Draw_Font, Brushes.Black, p)
             Draw_Font.Dispose()
 
         Else
             If Pict1.Image IsNot Nothing Then Pict1.Image.Dispose()
             Pict1.Image = Nothing
-            Pict2.Text = "超過確率図(" & CategoryIndex(IJKN) & ITANIS & ")"
-            pict3.Text = format2(CategoryIndex(IJKN), "##0") & ITANIS
+            Pict2.Text = "超過確率図(" & Durations(IJKN) & ITANIS & ")"
+            pict3.Text = format2(Durations(IJKN), "##0") & ITANIS
             Pict4.Text = "継続時間"
         End If
         x1 = 700

@@ -101,7 +101,7 @@ Partial Module ReportPrinter
 		'タイトルの出力
 		DrainageState.CurrentValue = 0.0#
 
-		DrainageState.ttl = "超過確率図(" & DrainageState.CategoryIndex(DrainageState.ColumnIndex) & DrainageState.ITANIS & ")"
+		DrainageState.ttl = "超過確率図(" & DrainageState.Durations(DrainageState.ColumnIndex) & DrainageState.ITANIS & ")"
 
 		' The title width is estimated as LenMbcs*2*5/4*POINTSET, and half the spare width is the
 		' left offset. For example, 20 characters at POINTSET 1 give 50 mm, so the offset in a 150

@@ -390,7 +390,7 @@ Partial Module ReportPrinter
                     Call SetTableHeaders(IKOUS)
                     For RowIndex = 1 To IKEIN
                         IPTR = IPTR + 1
-                        Naiyo(1 + IPTR + 1, 1) = format2(CategoryIndex(RowIndex), "###0")
+                        Naiyo(1 + IPTR + 1, 1) = format2(Durations(RowIndex), "###0")
                         Naiyo(1 + IPTR + 1, 2) = format2(CubeValues(IndexFour, RowIndex, CaseIndex), "###0.00")
                         For ColumnIndex = 1 To IKOUS
                             If BestRowIndex(CaseIndex) = IndexFour And BestColumnIndex(CaseIndex) = ColumnIndex Then
@@ -719,7 +719,7 @@ Partial Module ReportPrinter
         Dim ic As Single = 1
         For ISUB = CaseIndex To JJJ
             ic += 1
-            Naiyo(1, ic) = format2(CategoryIndex(ISUB), "0") & ITANIS
+            Naiyo(1, ic) = format2(Durations(ISUB), "0") & ITANIS
         Next ISUB
         CellFlags(1, 1) = 1
         Dim i As Single

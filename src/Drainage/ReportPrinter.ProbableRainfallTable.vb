@@ -476,7 +476,7 @@ S07:
     ''' </summary>
     Public Sub FillTableHeaders()
         Naiyo(1, 1) = "(" & format2(RowIndex + I0 - 1, "0") & ") " &
-        format2(CategoryIndex(RowIndex + I0 - 1), "0") & ITANIS & "確率雨量"
+        format2(Durations(RowIndex + I0 - 1), "0") & ITANIS & "確率雨量"
         ' CellFlags(1, 1) matches the number of header columns filled below: 6 in phase 1 and 2
         ' otherwise.
         If CalcPhase = 1 Then

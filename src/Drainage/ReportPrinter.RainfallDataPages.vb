@@ -119,7 +119,7 @@ Partial Module ReportPrinter
                 Else
                     FileNameKey = ","
                 End If
-                strJikan = strJikan & format2(CategoryIndex(i), "##0") & FileNameKey
+                strJikan = strJikan & format2(Durations(i), "##0") & FileNameKey
             Next
             ttl = "単位時間(" & ITANIS & ")" & strJikan
             myFontSize = CharSizeAdjust(ttl, Font_print, Xl)

@@ -3,7 +3,7 @@ Imports Drainage
 Namespace RainStrength
 ''' <summary>
 ''' Input screen for annual maximum rainfall. Grid rows are 0-based and the DrainageState arrays
-''' 1-based; FAOFFY and FBOFFY convert between them. DurationGrid column 1 mirrors CategoryIndex.
+''' 1-based; FAOFFY and FBOFFY convert between them. DurationGrid column 1 mirrors Durations.
 ''' RainfallGrid columns 1 and 2 mirror NENS and URYOS for the duration in IJKN. Column 0 of both
 ''' grids is a read-only row number.
 ''' </summary>
@@ -27,7 +27,7 @@ Public Class RitInput
     Dim FROGETYL As Integer = 0
     Dim FROGETXL As Integer = 0
     ''' <summary>
-    ''' Grid row r is array index r + FAOFFY, so with 1, row 0 is CategoryIndex(1). A column offset
+    ''' Grid row r is array index r + FAOFFY, so with 1, row 0 is Durations(1). A column offset
     ''' of 0 keeps grid and logical columns equal.
     ''' </summary>
     Dim FAOFFY As Integer = 1
@@ -301,7 +301,7 @@ Public Class RitInput
     End Function
 
     Public Sub ReportInvalidDate(ByVal ISEINOSUB As Integer)
-        MsgBox("継続時間" & DrainageState.CategoryIndex(DrainageState.IJKN) & DrainageState.ITANIS & "の" & DrainageState.III1 & "番目の" & vbCrLf & _
+        MsgBox("継続時間" & DrainageState.Durations(DrainageState.IJKN) & DrainageState.ITANIS & "の" & DrainageState.III1 & "番目の" & vbCrLf & _
                "年月日 " & DrainageState.NENS(DrainageState.IJKN, DrainageState.III1) & " は入力できません")
     End Sub
 
@@ -423,7 +423,7 @@ NMDNEXT_EXIT:
         For I = FBOFFY To RainfallGrid.Rows.Count
             RainfallGrid.Item(0, I - FBOFFY).Value = I
         Next
-        Label8.Text = DrainageState.CategoryIndex(DrainageState.IJKN).ToString & DrainageState.ITANIS
+        Label8.Text = DrainageState.Durations(DrainageState.IJKN).ToString & DrainageState.ITANIS
         W = 1
         Do
             For I = 1 To RainfallGrid.Rows.Count
@@ -483,9 +483,9 @@ NMDNEXT_EXIT:
                 Select Case FROPAITEPTN
                     Case 1
                         DurationGrid.Item(J, I - FAOFFY).Value = ""
-                        ' Clearing either column of a duration row zeroes that CategoryIndex
+                        ' Clearing either column of a duration row zeroes that Durations
                         ' entry.
-                        DrainageState.CategoryIndex(I) = 0
+                        DrainageState.Durations(I) = 0
                     Case 2
                         RainfallGrid.Item(J, I - FBOFFY).Value = ""
                         Select Case J
@@ -590,7 +590,7 @@ NMDNEXT_EXIT:
             Case 1
                 For J = L1 To L1 - 1
                     For I = L3 To L3 - 1
-                        DrainageState.CategoryIndex(J) = CInt(Val(DurationGrid.Item(1, J - FAOFFY).Value))
+                        DrainageState.Durations(J) = CInt(Val(DurationGrid.Item(1, J - FAOFFY).Value))
                     Next
                 Next
                 FROGETXT = L3 - 1
@@ -692,12 +692,12 @@ NMDNEXT_EXIT:
     End Sub
 
     ''' <summary>
-    ''' Redraws column 1 from CategoryIndex, one row per array entry from index 1.
+    ''' Redraws column 1 from Durations, one row per array entry from index 1.
     ''' </summary>
     Public Sub RefreshDurationGrid()
         Dim I As Integer
         For I = 1 To DurationGrid.Rows.Count
-            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.CategoryIndex(I).ToString
+            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.Durations(I).ToString
         Next
     End Sub
 
@@ -828,7 +828,7 @@ NMDNEXT_EXIT:
         ' nothing behind. With 3 durations, entries 4 to 30 become 0.
         DrainageState.ColumnIndex = L1 + 1
         While DrainageState.ColumnIndex <= 30
-            DrainageState.CategoryIndex(DrainageState.ColumnIndex) = 0
+            DrainageState.Durations(DrainageState.ColumnIndex) = 0
             DrainageState.ColumnIndex = DrainageState.ColumnIndex + 1
         End While
         J = L1
@@ -836,7 +836,7 @@ NMDNEXT_EXIT:
         ' Each duration must be non-zero. On the first gap the focus goes to the first row, not to
         ' the empty one.
         While DrainageState.ColumnIndex <= J
-            If DrainageState.CategoryIndex(DrainageState.ColumnIndex) = 0 Then
+            If DrainageState.Durations(DrainageState.ColumnIndex) = 0 Then
                 MsgBox("継続時間の一部が未入力")
                 '
                 FROGETXT = 1
@@ -870,11 +870,11 @@ NMDNEXT_EXIT:
                 ' An empty date or an amount of 0 counts as missing, so a real 0 mm value cannot
                 ' pass. The grid switches to that duration before the message returns control.
                 If DrainageState.NENS(DrainageState.RowIndex, DrainageState.ColumnIndex) = "" Or DrainageState.URYOS(DrainageState.RowIndex, DrainageState.ColumnIndex) = 0 Then
-                    MsgBox("継続時間" & DrainageState.CategoryIndex(DrainageState.RowIndex) & DrainageState.ITANIS & "における" & vbCrLf & _
+                    MsgBox("継続時間" & DrainageState.Durations(DrainageState.RowIndex) & DrainageState.ITANIS & "における" & vbCrLf & _
                            "降雨データの一部が未入力")
                     '
                     DrainageState.IJKN = DrainageState.RowIndex
-                    Label8.Text = DrainageState.CategoryIndex(DrainageState.IJKN).ToString & DrainageState.ITANIS
+                    Label8.Text = DrainageState.Durations(DrainageState.IJKN).ToString & DrainageState.ITANIS
                     Call ShowRainfall()
                     FROGETXL = 1
                     FROGETYL = 1
@@ -1238,7 +1238,7 @@ NMDNEXT_EXIT:
         KeyPreview = True
         I = 1
         While I <= DurationGrid.Rows.Count
-            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.CategoryIndex(I)
+            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.Durations(I)
             I = I + 1
         End While
         '
@@ -1277,7 +1277,7 @@ NMDNEXT_EXIT:
             GoTo 00050
         Else
         End If
-        Label8.Text = DrainageState.CategoryIndex(DrainageState.IJKN).ToString & DrainageState.ITANIS
+        Label8.Text = DrainageState.Durations(DrainageState.IJKN).ToString & DrainageState.ITANIS
 
         N = 1
         Do
@@ -1895,7 +1895,7 @@ NMDNEXT_EXIT:
             FROGETXT = 1
             FROGETYT = 0
             DurationGrid.Columns(FROGETXT).HeaderText = "継続時間(" & DrainageState.ITANIS & ")"
-            Label8.Text = (DrainageState.CategoryIndex(DrainageState.IJKN).ToString & DrainageState.ITANIS)
+            Label8.Text = (DrainageState.Durations(DrainageState.IJKN).ToString & DrainageState.ITANIS)
             FROGETXT = 1
             FROGETYT = 1
             If Text1.Visible Then
@@ -1914,7 +1914,7 @@ NMDNEXT_EXIT:
             FROGETXT = 1
             FROGETYT = 0
             DurationGrid.Columns(FROGETXT).HeaderText = "継続時間(" & DrainageState.ITANIS & ")"
-            Label8.Text = (DrainageState.CategoryIndex(DrainageState.IJKN).ToString & DrainageState.ITANIS)
+            Label8.Text = (DrainageState.Durations(DrainageState.IJKN).ToString & DrainageState.ITANIS)
             FROGETXT = 1
             FROGETYT = 1
             If Text1.Visible Then
@@ -1992,13 +1992,13 @@ NMDNEXT_EXIT:
     Private Sub DurationGrid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DurationGrid.CellEndEdit
         FROGETXT = DurationGrid.CurrentCellAddress.X + FAOFFX
         FROGETYT = DurationGrid.CurrentCellAddress.Y + FAOFFY
-        DrainageState.CategoryIndex(FROGETYT) = CInt(Val(faKeyPressed().Trim))
+        DrainageState.Durations(FROGETYT) = CInt(Val(faKeyPressed().Trim))
         Call PageMoveCtl(CType(sender, DataGridView))
     End Sub
 
     ''' <summary>
     ''' Text1 leave: the count must be at least 1. A rejected entry restores iniuxt and keeps the
-    ''' focus here. Shrinking the count keeps the hidden CategoryIndex values; Command21_Click
+    ''' focus here. Shrinking the count keeps the hidden Durations values; Command21_Click
     ''' zeroes them before calculation.
     ''' </summary>
     Private Sub fakei()
@@ -2053,7 +2053,7 @@ NMDNEXT_EXIT:
         End While
         I = 1
         While I <= DrainageState.IKEIN
-            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.CategoryIndex(I).ToString
+            DurationGrid.Item(1, I - FAOFFY).Value = DrainageState.Durations(I).ToString
             I = I + 1
         End While
         If DurationGrid.Visible Then
@@ -2134,7 +2134,7 @@ NMDNEXT_EXIT:
     Private Sub PageMoveCtl(ByVal dg As DataGridView)
         Dim X As Integer
         X = dg.CurrentCell.RowIndex
-        Label8.Text = (DrainageState.CategoryIndex(X + FAOFFY).ToString & DrainageState.ITANIS)
+        Label8.Text = (DrainageState.Durations(X + FAOFFY).ToString & DrainageState.ITANIS)
     End Sub
 
     ''' <summary>
@@ -2254,16 +2254,16 @@ NMDNEXT_EXIT:
     End Sub
 
     ''' <summary>
-    ''' After pasting, every row is read back into CategoryIndex. The loop stops at the smaller of
-    ''' the last grid row and CategoryIndex.Length - FAOFFY.
+    ''' After pasting, every row is read back into Durations. The loop stops at the smaller of
+    ''' the last grid row and Durations.Length - FAOFFY.
     ''' </summary>
     Private Sub GyppasteFa()
         Dim I As Integer
         GeneralUtilities.PasteDataGridView(DurationGrid)
         FROGETXT = 1
-        For I = 0 To If(DurationGrid.Rows.Count - 1 < DrainageState.CategoryIndex.Length - FAOFFY, DurationGrid.Rows.Count - 1, DrainageState.CategoryIndex.Length - FAOFFY)
+        For I = 0 To If(DurationGrid.Rows.Count - 1 < DrainageState.Durations.Length - FAOFFY, DurationGrid.Rows.Count - 1, DrainageState.Durations.Length - FAOFFY)
             FROGETYT = I + FAOFFY
-            DrainageState.CategoryIndex(FROGETYT) = CInt(Val(faKeyPressed().Trim))
+            DrainageState.Durations(FROGETYT) = CInt(Val(faKeyPressed().Trim))
         Next
     End Sub
 
@@ -2296,16 +2296,16 @@ NMDNEXT_EXIT:
     End Sub
 
     ''' <summary>
-    ''' Cleared cells are read back through Val, so each becomes 0 in CategoryIndex.
+    ''' Cleared cells are read back through Val, so each becomes 0 in Durations.
     ''' </summary>
     Private Sub GypcutFa()
         Dim I As Integer
         Dim cols As ColProp() = New ColProp() {New ColProp(1, "0")}
         GeneralUtilities.DeleteDataGridView(DurationGrid, cols)
         FROGETXT = 1
-        For I = 0 To If(DurationGrid.Rows.Count - 1 < DrainageState.CategoryIndex.Length - FAOFFY, DurationGrid.Rows.Count - 1, DrainageState.CategoryIndex.Length - FAOFFY)
+        For I = 0 To If(DurationGrid.Rows.Count - 1 < DrainageState.Durations.Length - FAOFFY, DurationGrid.Rows.Count - 1, DrainageState.Durations.Length - FAOFFY)
             FROGETYT = I + FAOFFY
-            DrainageState.CategoryIndex(FROGETYT) = CInt(Val(faKeyPressed().Trim))
+            DrainageState.Durations(FROGETYT) = CInt(Val(faKeyPressed().Trim))
         Next
     End Sub
 

@@ -323,7 +323,7 @@ Public Class Ritkotae
                 ' 継続時間
                 For iRow As Integer = 0 + 1 To DrainageState.IKEIN * 5 Step 5
                     DrainageState.ColumnIndex = DrainageState.ColumnIndex + 1
-                    RainfallTable(1, iRow - GridRowStartPosision).Value = DrainageState.CategoryIndex(DrainageState.ColumnIndex).ToString
+                    RainfallTable(1, iRow - GridRowStartPosision).Value = DrainageState.Durations(DrainageState.ColumnIndex).ToString
                 Next
 
                 ' 解法
@@ -381,7 +381,7 @@ Public Class Ritkotae
                 ' 継続時間
                 For iRow As Integer = 0 + 1 To DrainageState.IKEIN
                     DrainageState.ColumnIndex = DrainageState.ColumnIndex + 1
-                    RainfallTable(1, iRow - GridRowStartPosision).Value = DrainageState.CategoryIndex(DrainageState.ColumnIndex).ToString
+                    RainfallTable(1, iRow - GridRowStartPosision).Value = DrainageState.Durations(DrainageState.ColumnIndex).ToString
                 Next
 
                 ' 解法
