@@ -58,7 +58,7 @@ Partial Module DrainageState
             'added 20141202
 
             For I = 1 To 11
-                GeneralUtilities.SaveData(sw, CurrentRow, ColumnIndex2, I)
+                GeneralUtilities.SaveData(sw, HeightLevelBackup(CurrentRow, ColumnIndex2, I))
             Next I
 
             ' RowIndex and ColumnIndex are not declared in this method, so these loops and the
