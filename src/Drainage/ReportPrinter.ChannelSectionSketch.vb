@@ -1,7 +1,7 @@
 Namespace Drainage
 Partial Module ReportPrinter
 #Region "角度土の形状を表す"
-    Public Sub Kadodanmen(Pict1 As Control, IKCASE As Integer, IYOSU As Single, GX1 As Single, GY1 As Single, ICOSU As Integer, IBRVD As Integer)
+    Public Sub Kadodanmen(Pict1 As Control, IKCASE As Integer, IYOSU As Single, ByRef GX1 As Single, ByRef GY1 As Single, ICOSU As Integer, IBRVD As Integer)
 
         Dim XX, YY As Single
         Dim BX, DX, CB, CDL As Single
