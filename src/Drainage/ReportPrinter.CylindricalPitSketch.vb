@@ -4,7 +4,7 @@ Option Explicit On
 Namespace Drainage
 Partial Module ReportPrinter
 	
-	Public Sub HoSintoEnMasu(ByVal Pict2 As System.Windows.Forms.Control, ByVal IHONKAN As Integer, ByVal BAI As Single, ByVal GX1 As Single, ByVal GY1 As Single, ByVal Mojisize As Single, ByVal I1D As Integer, ByVal UNo As Integer)
+	Public Sub HoSintoEnMasu(ByVal Pict2 As System.Windows.Forms.Control, ByVal IHONKAN As Integer, ByVal BAI As Single, ByRef GX1 As Single, ByRef GY1 As Single, ByRef Mojisize As Single, ByVal I1D As Integer, ByVal UNo As Integer)
 		Dim I1 As Integer
 		Dim J1 As Integer
 		Dim KOUSUU As Single

@@ -7,7 +7,7 @@ Partial Module ReportPrinter
 	''' size follow BAI and only item names are printed (IND1=0). Otherwise values are printed
 	''' (IND1=1).
 	''' </summary>
-	Public Sub HoSintoBoxMasu(ByVal Pict2 As Control, ByVal IHONKAN As Integer, ByVal BAI As Single, ByVal GX1 As Single, ByVal GY1 As Single, ByVal Mojisize As Single, ByVal I1D As Integer, ByVal UNo As Integer)
+	Public Sub HoSintoBoxMasu(ByVal Pict2 As Control, ByVal IHONKAN As Integer, ByVal BAI As Single, ByRef GX1 As Single, ByRef GY1 As Single, ByRef Mojisize As Single, ByVal I1D As Integer, ByVal UNo As Integer)
 
 		Dim STR1, tani As String
 		Dim KEISUSTR As String
