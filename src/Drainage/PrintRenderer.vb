@@ -968,6 +968,9 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         ' call. PrnTani calls without a height then measure with it.
         NowPictureBox.Font = New Font(NowPictureBox.Font.FontFamily, Pointfmm(H))
 
+        ' The bar starts 1 mm after TOSHOS. RP is the text height, the step for the rows and bars.
+        w0 = g1.MeasureOnPage(TOSHOS, NowPictureBox.Font).Width + 1
+        RP = g1.MeasureOnPage("A", NowPictureBox.Font).Height
         xpos0 = ZX
         ypos0 = ZY
 
@@ -1560,6 +1563,8 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
             w8 = w5 + 1
         End If
 
+        ' RP is the text height, the step for the rows and bars.
+        RP = g1.MeasureOnPage("A", NowPictureBox.Font).Height
         h1 = ypos0
 
         xpos = xpos0 + w1
