@@ -1785,7 +1785,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         ICOL(7) = 12
         ISTYLE(7) = 2
         ICOL(8) = 9
-        ISTYLE(7) = 0
+        ISTYLE(8) = 0
 
         Dim i As Integer
         If IPICPRN = 1 Then
@@ -1818,7 +1818,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
         ICOL(7) = 0
         ISTYLE(7) = 1
         ICOL(8) = 0
-        ISTYLE(7) = 0
+        ISTYLE(8) = 0
 
         Dim i As Integer
         If IPICPRN = 1 Then
