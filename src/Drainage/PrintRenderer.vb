@@ -1876,7 +1876,7 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
 
             Dim tr2 As Integer = 0
             For i = 1 To 40
-                If LenMbcs(Mid(JJ4, tr + 1, tr + i)) / 2 > Icolumsu + 2 Then
+                If LenMbcs(Mid(JJ4, tr + 1, i)) / 2 > Icolumsu + 2 Then
 
                     tr2 = tr + i - 1
                     Exit For
@@ -1886,11 +1886,11 @@ ByVal Kaishi As Single, ByVal Owari As Single, ByVal Wid As Single, ByVal Stl As
             ttl = Mid(JJ4, 1, tr)
             PrnText(PageX1, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
 
-            If tr2 = 1 Then
+            If tr2 > 0 Then
 
                 CurrentValue = CurrentValue + 1
 
-                ttl = Mid(JJ4, tr + 1, tr2)
+                ttl = Mid(JJ4, tr + 1, tr2 - tr)
                 PrnText(PageX1 + Hed * 2, PageY1 + CurrentValue * 5, 0, ttl, 0, 4, 0)
                 tr = tr2
             End If
