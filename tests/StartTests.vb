@@ -32,6 +32,39 @@ Public Class StartTests
         Assert.Equal("12.5", Rain(0))
     End Sub
 
+    ''' <summary>
+    ''' Dates and rainfall pasted at the first date alone (Rows 0) or into Rows rows of both
+    ''' columns: a block from a spreadsheet ends with a newline, a line from an editor may stop
+    ''' after its date. A taller selection repeats the block; what it does not cover stays.
+    ''' </summary>
+    <Theory>
+    <InlineData("2001.07.02" & vbTab & "20" & vbCrLf & "2002.07.02" & vbTab & "21" & vbCrLf, 0, "2001.07.02 20|2002.07.02 21|2003.07.01 18.2")>
+    <InlineData("2001.07.02" & vbTab & "20" & vbLf & "2002.07.02" & vbLf, 0, "2001.07.02 20|2002.07.02 15|2003.07.01 18.2")>
+    <InlineData("2001.07.02" & vbTab & "20" & vbCrLf & "2002.07.02" & vbTab & "21" & vbCrLf, 3, "2001.07.02 20|2002.07.02 21|2001.07.02 20|2004.07.01 13.1")>
+    <InlineData("2001.07.02" & vbTab & "20" & vbLf & "2002.07.02" & vbLf, 3, "2001.07.02 20|2002.07.02 15|2001.07.02 20|2004.07.01 13.1")>
+    Public Sub PasteFillsTheCellsTheBlockCovers(Block As String, Rows As Integer, Expected As String)
+        Dim Dates() As String = Nothing, Rain() As String = Nothing
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData())
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(Screen)
+                      Dim Input = DirectCast(Screen, RitInput)
+                      Clipboard.SetText(Block)
+                      Input.RainfallGrid.CurrentCell = Input.RainfallGrid.Item(1, 0)
+                      For Row = 0 To Rows - 1
+                          Input.RainfallGrid.Item(1, Row).Selected = True
+                          Input.RainfallGrid.Item(2, Row).Selected = True
+                      Next
+                      Input.PasteFb.PerformClick()
+                      Dates = Column(Input.RainfallGrid, 1)
+                      Rain = Column(Input.RainfallGrid, 2)
+                      Input.Command20.PerformClick()
+                  End Sub)
+        End Using
+        Assert.Equal(Expected, String.Join("|", Dates.Zip(Rain, Function(d, r) d & " " & r).Take(Expected.Split("|"c).Length)))
+    End Sub
+
     <Fact>
     Public Sub NewClearsTheInput()
         Dim Durations() As String = Nothing, Dates() As String = Nothing

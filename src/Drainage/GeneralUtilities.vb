@@ -104,8 +104,8 @@ Module GeneralUtilities
             Dim ClipBoardText As String = Windows.Forms.Clipboard.GetDataObject().GetData(DataFormats.StringFormat)
             Dim ClipBoardTextList As New List(Of List(Of String))
             ' Splits on CRLF or bare LF so text from Excel and from plain editors both give one
-            ' row per line; a trailing newline leaves a last row holding one empty field.
-            Dim SplitedClipBoardText As String() = Text.RegularExpressions.Regex.Split(ClipBoardText, "\r\n|\n")
+            ' row per line; a trailing newline ends the last line and makes no row of its own.
+            Dim SplitedClipBoardText As String() = Text.RegularExpressions.Regex.Split(Text.RegularExpressions.Regex.Replace(ClipBoardText, "(\r\n|\n)\z", ""), "\r\n|\n")
             For Each Str As String In SplitedClipBoardText
                 Dim Temp As New List(Of String)
                 Temp.AddRange(Str.Split(vbTab))
@@ -145,7 +145,8 @@ Module GeneralUtilities
                         If ClipBoardY > ClipBoardTextList.Count - 1 Then
                             ClipBoardY = 0
                         End If
-                        DGV.Item(X, Y).Value = ClipBoardTextList(ClipBoardY)(ClipBoardX)
+                        ' A line shorter than the first leaves the cells past its end as they are.
+                        If ClipBoardX < ClipBoardTextList(ClipBoardY).Count Then DGV.Item(X, Y).Value = ClipBoardTextList(ClipBoardY)(ClipBoardX)
                         ClipBoardY += 1
                     Next
                     ClipBoardX += 1
@@ -164,7 +165,8 @@ Module GeneralUtilities
                 For X As Integer = MinX To MaxX - 1
                     ClipBoardY = 0
                     For Y As Integer = MinY To MaxY - 1
-                        DGV.Item(X, Y).Value = ClipBoardTextList(ClipBoardY)(ClipBoardX)
+                        ' A line shorter than the longest leaves the cells past its end as they are.
+                        If ClipBoardX < ClipBoardTextList(ClipBoardY).Count Then DGV.Item(X, Y).Value = ClipBoardTextList(ClipBoardY)(ClipBoardX)
                         ClipBoardY += 1
                     Next
                     ClipBoardX += 1
