@@ -322,11 +322,11 @@ Partial Module ReportPrinter
                         ' value, so the curve ends at the estimate. MGXP is only updated when the
                         ' estimate is positive. Otherwise it keeps the previous point's value.
                         If (x_MIN <> 1) And (_columnIndex = x_MIN) Then
-                            If DrainageState.EstimateTable4(DrainageState.IJKN, 25) > 0 Then MGXP = CSng(MGX + GRAFHI * (Math.Log(DrainageState.EstimateTable4(DrainageState.IJKN, 25)) - DrainageState.CellOffsetX(1)) * 0.434294481)
+                            If DrainageState.EstimateTable4(DrainageState.IJKN, 25) > 0 Then MGXP = CSng(MGX + GRAFHI * (Math.Log(DrainageState.EstimateTable4(DrainageState.IJKN, 25)) * 0.434294481 - DrainageState.CellOffsetX(1)))
                             U1 = DrainageState.EstimateTable4(DrainageState.IJKN, 25) + DrainageState.BoundsTwo(DrainageState.IJKN)
 
                         ElseIf (x_MAX <> 1) And (_columnIndex = x_MAX) Then
-                            If DrainageState.EstimateTable4(DrainageState.IJKN, 1) > 0 Then MGXP = CSng(MGX + GRAFHI * (Math.Log(DrainageState.EstimateTable4(DrainageState.IJKN, 1)) - DrainageState.CellOffsetX(1)) * 0.434294481)
+                            If DrainageState.EstimateTable4(DrainageState.IJKN, 1) > 0 Then MGXP = CSng(MGX + GRAFHI * (Math.Log(DrainageState.EstimateTable4(DrainageState.IJKN, 1)) * 0.434294481 - DrainageState.CellOffsetX(1)))
                             U1 = DrainageState.EstimateTable4(DrainageState.IJKN, 1) + DrainageState.BoundsTwo(DrainageState.IJKN)
 
                         Else
