@@ -574,6 +574,8 @@ Partial Module ReportPrinter
                     U1 = DrainageState.EstimateTable3(DrainageState.IJKN, 25)
                 Case 4
                     U1 = DrainageState.EstimateTable4(DrainageState.IJKN, 25)
+                Case 5
+                    U1 = DrainageState.EstimateTable5(DrainageState.IJKN, 25)
             End Select
         End If
 
