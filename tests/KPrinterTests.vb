@@ -86,6 +86,94 @@ Public Class KPrinterTests
         Return Items.Cast(Of Object).Select(Function(i) CStr(i.GetType().GetField("Text").GetValue(i))).ToList()
     End Function
 
+    ''' <summary>
+    ''' A copy of the test file with its second line, the input screen's choices, replaced: the
+    ''' method (the Combo1 index + 1; 6 is 岩井法(両側) alone) first, plus display (1 on, 2 off) last.
+    ''' </summary>
+    Private Shared Function DataWithChoices(Choices As String) As String
+        Dim Sjis = System.Text.Encoding.GetEncoding("shift_jis")
+        Dim Lines = IO.File.ReadAllLines(CopyOfData(), Sjis)
+        Lines(1) = Choices
+        Dim Chosen = IO.Path.Combine(IO.Path.GetTempPath(), "choices.rid")
+        IO.File.WriteAllLines(Chosen, Lines, Sjis)
+        Return Chosen
+    End Function
+
+    ''' <summary>
+    ''' The marks of the observed values, the only circles, on the report's exceedance graph of the
+    ''' first duration.
+    ''' </summary>
+    Private Shared Function PrintedMarks() As List(Of Point)
+        Dim Index = Enumerable.Range(0, PrintPages.Count).First(Function(i) PageTexts(i).Contains("超過確率図(10分)"))
+        Dim Items = DirectCast(GetType(PrintData).GetField("CirDataList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
+        Return Items.Cast(Of Object).Select(Function(i) DirectCast(i.GetType().GetField("Location").GetValue(i), Point)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The marks of the observed values, red dots, on the results screen's exceedance graph of the
+    ''' first duration: the pixels inside them.
+    ''' </summary>
+    Private Shared Function ScreenMarks(Data As String) As List(Of Point)
+        Dim Marks As New List(Of Point)
+        Using Menu As New RitMenu()
+            Menu.Show()
+            Menu.OpenData(CopyOfData(Data))
+            Drive(Sub() Menu.CommandInput.PerformClick(),
+                  Sub(f) Back(f, DirectCast(f, RitInput).Command21, DirectCast(f, RitInput).Command20),
+                  Sub(f)
+                      Dim Results = DirectCast(f, Ritkotae)
+                      Results.Command2.PerformClick()
+                      Dim Img = DirectCast(Results.Picture3.Image, Bitmap)
+                      Dim Red = Function(x As Integer, y As Integer) Img.GetPixel(x, y).ToArgb() = Color.Red.ToArgb()
+                      For x = 1 To Img.Width - 2
+                          For y = 1 To Img.Height - 2
+                              If Red(x, y) AndAlso Red(x - 1, y) AndAlso Red(x + 1, y) AndAlso Red(x, y - 1) AndAlso Red(x, y + 1) Then Marks.Add(New Point(x, y))
+                          Next
+                      Next
+                      Results.Command20.PerformClick()
+                  End Sub)
+        End Using
+        Return Marks
+    End Function
+
+    ''' <summary>
+    ''' 岩井法(両側) alone marks the observed values at or above its lowest estimate, 0.67 mm for
+    ''' 10 min: all 15.
+    ''' </summary>
+    <Fact>
+    Public Sub TwoSidedIwaiAloneMarksTheObservedValuesOnThePrintedGraph()
+        Dim Marks As List(Of Point) = Nothing
+        WithReport(DataWithChoices("6,4,1,15,2"), Sub(Settings)
+                                                  End Sub,
+                   Sub(Report) Marks = PrintedMarks())
+        Assert.Equal(15, Marks.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Plus display draws each return period T at T − 1, the curves and the observed values alike:
+    ''' the least value it marks, 16.8 mm at about 2.3 years, goes down to about 1.3 years. Without
+    ''' plus display that value is marked too, at the same x.
+    ''' </summary>
+    <Fact>
+    Public Sub PlusDisplayMovesTheObservedValuesDownOnScreenAndInPrint()
+        ' The lowest mark at the least value's x with plus display, then without.
+        Dim Least = Function(Plus As List(Of Point), Plain As List(Of Point))
+                        Dim X = Plus.Min(Function(p) p.X)
+                        Return {Plus.Where(Function(p) p.X = X).Max(Function(p) p.Y), Plain.Where(Function(p) p.X = X).Max(Function(p) p.Y)}
+                    End Function
+        Dim OnScreen = Least(ScreenMarks(DataWithChoices("5,4,1,15,1")), ScreenMarks("talbot3x15.rid"))
+        Assert.True(OnScreen(0) > OnScreen(1), String.Join(" ", OnScreen))
+        Dim PlusInPrint As List(Of Point) = Nothing, PlainInPrint As List(Of Point) = Nothing
+        WithReport(DataWithChoices("5,4,1,15,1"), Sub(Settings)
+                                                  End Sub,
+                   Sub(Report) PlusInPrint = PrintedMarks())
+        WithReport("talbot3x15.rid", Sub(Settings)
+                                     End Sub,
+                   Sub(Report) PlainInPrint = PrintedMarks())
+        Dim InPrint = Least(PlusInPrint, PlainInPrint)
+        Assert.True(InPrint(0) > InPrint(1), String.Join(" ", InPrint))
+    End Sub
+
     <Fact>
     Public Sub CoverOfOneDurationEndsWithTheSiteName()
         Dim Cover As List(Of String) = Nothing

@@ -622,15 +622,15 @@ A_1580:
                     Fb1 = Fa  '2010/07/23
                 End If
 
-                ' CellFlags falls as the index rises. The loop finds the two rows bracketing Fa
+                ' CellFlags falls as the index rises. The loop finds the two rows bracketing Fb1
                 ' and interpolates U linearly between their CellUnits. Example: flags 50 and 40
-                ' with units 0 and 0.25 and Fa = 45 give U4 = 0.125. Equal flags skip the step, so
+                ' with units 0 and 0.25 and Fb1 = 45 give U4 = 0.125. Equal flags skip the step, so
                 ' U4 keeps its previous value.
                 For _columnIndex = 2 To 35
-                    If (Fa <= DrainageState.CellFlags(_columnIndex - 1) And Fa >= DrainageState.CellFlags(_columnIndex)) Then
+                    If (Fb1 <= DrainageState.CellFlags(_columnIndex - 1) And Fb1 >= DrainageState.CellFlags(_columnIndex)) Then
                         If DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex) = 0 Then
                         Else
-                            U4 = ((CellUnits(_columnIndex) - CellUnits(_columnIndex - 1)) * (DrainageState.CellFlags(_columnIndex - 1) - Fa) + CellUnits(_columnIndex - 1) * (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))) / (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))  '2010/07/23END
+                            U4 = ((CellUnits(_columnIndex) - CellUnits(_columnIndex - 1)) * (DrainageState.CellFlags(_columnIndex - 1) - Fb1) + CellUnits(_columnIndex - 1) * (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))) / (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))  '2010/07/23END
                         End If
                         Y = (350 - ((U4 - U0) / 0.1 * Vv))
                         GoTo A_4760
@@ -639,7 +639,7 @@ A_1580:
                     End If
                 Next _columnIndex
 A_4760:
-                ' Reached both by the jump and when the loop ends; Y stays 0 when no rows bracket Fa.
+                ' Reached both by the jump and when the loop ends; Y stays 0 when no rows bracket Fb1.
                 If Y <> 0 Then Y = (350 - ((U4 - U0) / 0.1 * Vv))
 
                 ' Marker radius in twips: 30 on screen, 10 in print. It is not scaled by

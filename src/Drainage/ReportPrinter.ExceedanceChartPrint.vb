@@ -603,13 +603,13 @@ Partial Module ReportPrinter
                 End If
 
 
-                ' CellFlags falls with index. This finds the pair bracketing RYO and interpolates
-                ' CellUnits linearly. For example, flags 50/40, units 0/0.25 and RYO 45 give HOKAN
-                ' = 0.125. If no pair brackets RYO, no circle is drawn.
+                ' CellFlags falls with index. This finds the pair bracketing ydmy and interpolates
+                ' CellUnits linearly. For example, flags 50/40, units 0/0.25 and ydmy 45 give HOKAN
+                ' = 0.125. If no pair brackets ydmy, no circle is drawn.
                 For _columnIndex = 2 To 35
-                    If RYO <= DrainageState.CellFlags(_columnIndex - 1) And RYO >= DrainageState.CellFlags(_columnIndex) Then
+                    If ydmy <= DrainageState.CellFlags(_columnIndex - 1) And ydmy >= DrainageState.CellFlags(_columnIndex) Then
                         If (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex)) <> 0 Then
-                            HOKAN = ((DrainageState.CellUnits(_columnIndex) - DrainageState.CellUnits(_columnIndex - 1)) * (DrainageState.CellFlags(_columnIndex - 1) - RYO) + DrainageState.CellUnits(_columnIndex - 1) * (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))) / (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))
+                            HOKAN = ((DrainageState.CellUnits(_columnIndex) - DrainageState.CellUnits(_columnIndex - 1)) * (DrainageState.CellFlags(_columnIndex - 1) - ydmy) + DrainageState.CellUnits(_columnIndex - 1) * (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))) / (DrainageState.CellFlags(_columnIndex - 1) - DrainageState.CellFlags(_columnIndex))
                         End If
 
                         WORK3 = CSng(Y2 - (GR2 - PXdmy) / 0.1 * GRAFYO * PYdmy)
