@@ -145,7 +145,7 @@ Module PrintRenderer
         End If
 
         If H > 0 Then
-            font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(H))
+            font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(H), font1.Style)
         End If
         hsUsed = H
 
@@ -156,7 +156,7 @@ Module PrintRenderer
             ' With H of 0, hsWork starts at 0 and the loop does not run.
             Do While g1.MeasureOnPage(t, font1).Width > w And hsWork > 0.5
                 hsWork = hsWork - 0.1
-                font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(hsWork))
+                font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(hsWork), font1.Style)
                 If hsWork <= 0.5 Then
                     Exit Do
                 End If
