@@ -419,7 +419,7 @@ Module PrintRenderer
                 ' chosen above is kept.
                 font1 = New Font(NowPictureBox.Font.FontFamily, Pointfmm(hsUsed * 2 / 3))
             End If
-            fontSize = g1.MeasureOnPage(tx8(Tashir), font1)
+            fontSize = g1.MeasureOnPage(tx8(1), font1)
 
             h2 = fontSize.Height
 
