@@ -386,7 +386,7 @@ Module PrintRenderer
                 Tashir = 1
             End If
 
-            If tx8(2) <> "" Then
+            If lcount > 1 AndAlso tx8(2) <> "" Then
                 ' The second raised entry gets the same treatment, but only when text follows it.
                 ' Its blanks become two-thirds as many spaces: 3 characters leave Int(3 * 2 / 3) =
                 ' 2 spaces.
