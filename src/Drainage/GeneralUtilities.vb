@@ -474,8 +474,10 @@ Module GeneralUtilities
         Dim TextLength As Double = G.MeasureOnPage(C, CFont).Width
         Dim Margin As Double = MaxLength - 5
         ' Shrinks the font by 0.1 at a time until the text width in mm fits MaxLength minus a 5 mm
-        ' margin. For example, MaxLength 30 gives a 25 mm target.
-        Do While TextLength > Margin And FSize > 0
+        ' margin. For example, MaxLength 30 gives a 25 mm target. Text that never fits stops at
+        ' about 0.1: one step more, with rounding, could land on or just below zero, which no font
+        ' takes.
+        Do While TextLength > Margin And FSize > 0.15
             FSize -= 0.1
             TextLength = G.MeasureOnPage(C, New Font(CFont.FontFamily, FSize, GraphicsUnit.Millimeter)).Width
         Loop
