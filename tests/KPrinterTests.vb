@@ -82,8 +82,15 @@ Public Class KPrinterTests
     ''' The texts drawn on a page of the report.
     ''' </summary>
     Private Shared Function PageTexts(Index As Integer) As List(Of String)
+        Return PageField(Of String)(Index, "Text")
+    End Function
+
+    ''' <summary>
+    ''' One field (Text, Location or Font) of each text drawn on a page of the report.
+    ''' </summary>
+    Private Shared Function PageField(Of T)(Index As Integer, Field As String) As List(Of T)
         Dim Items = DirectCast(GetType(PrintData).GetField("StrDataList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
-        Return Items.Cast(Of Object).Select(Function(i) CStr(i.GetType().GetField("Text").GetValue(i))).ToList()
+        Return Items.Cast(Of Object).Select(Function(i) CType(i.GetType().GetField(Field).GetValue(i), T)).ToList()
     End Function
 
     ''' <summary>
@@ -182,6 +189,36 @@ Public Class KPrinterTests
                    Sub(Report) Cover = PageTexts(0))
         Assert.Contains("three durations", Cover)
         Assert.Single(Cover, "【プリントアウト内容】")
+    End Sub
+
+    <Fact>
+    Public Sub CoverUnderlinesTheFileNameAndTheFormula()
+        Dim Underlined As List(Of String) = Nothing
+        WithReport("talbot3x15.rid", Sub(Settings)
+                                     End Sub,
+                   Sub(Report)
+                       Dim Fonts = PageField(Of Font)(0, "Font")
+                       Underlined = PageTexts(0).Where(Function(Item, i) Fonts(i).Underline).ToList()
+                   End Sub)
+        ' The test file's probable rainfall formula is Iwai's, one-sided.
+        Assert.Equal({"screentests.rid", "岩井法(片側)"}, Underlined)
+    End Sub
+
+    <Fact>
+    Public Sub FormulaExponentIsRaised()
+        Dim Raised As String = Nothing, Lift As Integer
+        WithReport("kimijima4x12.rid", Sub(Settings)
+                                       End Sub,
+                   Sub(Report)
+                       ' The form r = a / (t^n + b) prints "t  + b", then the exponent over its gap.
+                       Dim Page = Enumerable.Range(0, PrintPages.Count).First(Function(p) PageTexts(p).Contains("t  + b"))
+                       Dim Texts = PageTexts(Page), Places = PageField(Of Point)(Page, "Location")
+                       Dim Base = Texts.IndexOf("t  + b")
+                       Raised = Texts(Base + 1)
+                       Lift = Places(Base).Y - Places(Base + 1).Y
+                   End Sub)
+        Assert.Equal("n", Raised)
+        Assert.True(Lift > 0, Lift.ToString())
     End Sub
 
     <Fact>
