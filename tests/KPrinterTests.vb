@@ -86,10 +86,11 @@ Public Class KPrinterTests
     End Function
 
     ''' <summary>
-    ''' One field (Text, Location or Font) of each text drawn on a page of the report.
+    ''' One field (Text, Location or Font) of each text, or of each item of another list such as
+    ''' the circles (CirDataList), drawn on a page of the report.
     ''' </summary>
-    Private Shared Function PageField(Of T)(Index As Integer, Field As String) As List(Of T)
-        Dim Items = DirectCast(GetType(PrintData).GetField("StrDataList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
+    Private Shared Function PageField(Of T)(Index As Integer, Field As String, Optional List As String = "StrDataList") As List(Of T)
+        Dim Items = DirectCast(GetType(PrintData).GetField(List, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
         Return Items.Cast(Of Object).Select(Function(i) CType(i.GetType().GetField(Field).GetValue(i), T)).ToList()
     End Function
 
@@ -112,8 +113,7 @@ Public Class KPrinterTests
     ''' </summary>
     Private Shared Function PrintedMarks() As List(Of Point)
         Dim Index = Enumerable.Range(0, PrintPages.Count).First(Function(i) PageTexts(i).Contains("超過確率図(10分)"))
-        Dim Items = DirectCast(GetType(PrintData).GetField("CirDataList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(PrintPages(Index)), IList)
-        Return Items.Cast(Of Object).Select(Function(i) DirectCast(i.GetType().GetField("Location").GetValue(i), Point)).ToList()
+        Return PageField(Of Point)(Index, "Location", "CirDataList")
     End Function
 
     ''' <summary>
